@@ -1,0 +1,511 @@
+Option Strict Off
+Option Explicit On 
+Partial Public Class MainFrm
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+    ''' <summary>
+    ''' Returns the shared field s, which is Nothing until it is assigned.
+    ''' </summary>
+    Public Shared Function getSingletonObject() As MainFrm
+        Return s
+    End Function
+
+    '旧版本调整工具条高度 BEGIN
+    '旧版本调整工具条高度 END
+
+#End Region
+
+    ''' <summary>
+    ''' Finds another process with the same name, restores and focuses its window, then ends this
+    ''' process with exit code 1.
+    ''' </summary>
+    Private Sub RuningDetect()
+        Dim instance As Process = GetRunningInstance(Process.GetCurrentProcess.ProcessName)
+        If Not instance Is Nothing Then
+            Dim lHwnd As IntPtr = instance.MainWindowHandle
+            Dim nohwnd As IntPtr
+            ' nohwnd is IntPtr.Zero. If the other copy has no main window, nothing is shown, but
+            ' this copy still exits.
+            If nohwnd.Equals(lHwnd) = False Then
+                'first step,Maximize the window. 
+                'This needs to be done before the SetForegroundWindow call.
+                ShowWindow(lHwnd, 3)
+                'Then we Set the focus.
+                SetForegroundWindow(lHwnd)
+            End If
+            'Then make this application quit. now user come back to first running instance
+            Environment.Exit(1)
+        End If
+    End Sub
+
+    Private Sub RegistrationFormModeDetect()
+        ' The "Register" argument only shows the registration dialog and then exits. The
+        ' second-copy check is skipped in this mode, so it can run next to an open copy. The match
+        ' is case sensitive after Trim.
+        If Environment.GetCommandLineArgs.Length > 1 AndAlso Environment.GetCommandLineArgs(1).Trim = "Register" Then
+            With New RegisterationFrm
+                .StartPosition = FormStartPosition.CenterScreen
+                .TopMost = True
+                .ShowDialog()
+            End With
+            Environment.Exit(1)
+        Else
+            RuningDetect()
+        End If
+    End Sub
+
+    Private Sub InitializeChildren()
+        MS_JET.MsJetDetection()
+        ListView1.ParentWindowType = "T1"
+        ' Assumes the first argument contains a backslash. If it does not, LastIndexOf gives -1
+        ' and Substring throws. For example, "C:\App\bin\x.exe" becomes "C:\App\bin" and then
+        ' "C:\App".
+        Dim path As String = Environment.GetCommandLineArgs()(0).Trim
+        path = path.Substring(0, path.LastIndexOf("\"))
+        SharedFunctions.SoftwarePath = path
+        If SharedFunctions.SoftwarePath.EndsWith("\bin") = True Then
+            SharedFunctions.SoftwarePath = SharedFunctions.SoftwarePath.Replace("\bin", "")
+        End If
+        Me.SuspendLayout()
+        ListView2.FullRowSelect = True
+        ListView2.SmallImageList = ImageList2
+        ListView2.Columns.Add("", -1, HorizontalAlignment.Left)
+        ListView2.Columns(0).Width = ListView2.Width - 6
+        ListView2.Font = New Font("Arial", 8.25!, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
+        ListView2.BackColor = Color.LightYellow
+        ' The image index equals the item position, so each item uses the ImageList2 image with
+        ' the same index. Reorder both together.
+        ListView2.Items.Add("Incoming Funds", 0)
+        ListView2.Items.Add("Outgoing Funds", 1)
+        ListView2.Items.Add("Transfers", 2)
+        ListView2.Items.Add("General Journal", 3)
+        ListView2.Items.Add("Reports", 4)
+        ListView2.Items.Add("Task List", 5)
+        ListView2.Items.Add("Setup", 6)
+        ListView2.Items.Add("Find", 7)
+        Me.ResumeLayout(False)
+    End Sub
+
+    Private Sub CDKeyTest()
+        Dim ret As DialogResult
+        Dim frm As New RegisterationFrm
+        ' After either registration dialog, startup continues whatever the dialog returns.
+        If MyRegistry.IsRegistered() = False Then
+            If MyRegistry.GetTrialDaysLeft() = 0 Then
+                MsgBox("Your registration has expired!" & vbCrLf & _
+                       "Please purchase DoMy Accounting.", 48)
+                ret = frm.ShowDialog
+            Else
+                If (New WelcomeFrm).ShowDialog = DialogResult.No Then
+                    ret = frm.ShowDialog
+                End If
+            End If
+        End If
+        ' SoftwarePath is written only when it is empty. An existing value is never overwritten.
+        If MyRegistry.getRegistry(Microsoft.Win32.Registry.ClassesRoot, "Micro Business Software", "SoftwarePath") = "" Then
+            MyRegistry.WriteRegistry(Microsoft.Win32.Registry.ClassesRoot, "Micro Business Software", "SoftwarePath", SharedFunctions.SoftwarePath)
+        End If
+    End Sub
+
+    Private Sub StartProgram()
+        CDKeyTest()
+        ' AdjustMDIChildrenSize reads ToolBarHeight, and it stays 0 until this line runs. Any
+        ' child sized before this ignores the toolbar.
+        ToolBarHeight = ToolBar1.Height
+        Dim filename As String
+        ' EndsWith is case sensitive and checks only the last letters, so any name ending in "eac"
+        ' counts, while ".EAC" falls through to the open dialog.
+        If Environment.GetCommandLineArgs.Length > 1 AndAlso Environment.GetCommandLineArgs()(1).Trim.EndsWith("eac") Then
+            OpenCompany(Environment.GetCommandLineArgs()(1).Trim)
+        ElseIf Environment.GetCommandLineArgs.Length > 1 AndAlso Environment.GetCommandLineArgs()(1).Trim.EndsWith("eab") Then
+            filename = (New BackupFrm).RestoreFile(Environment.GetCommandLineArgs()(1).Trim, SharedFunctions.SoftwarePath, Me)
+            ' RestoreFile signals failure with the literal string "Null", not Nothing. In that
+            ' case the open dialog is shown instead.
+            If filename = "Null" Then
+                ShowOpenDialog()
+            Else
+                OpenCompany(filename)
+                MessageBox.Show("Restore completed successfully.", "Restore", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Else
+            ShowOpenDialog()
+        End If
+    End Sub
+
+    Private Sub ShowOpenDialog()
+        Dim frm As New OpenDialog, dsloc As New DataSet
+        Try
+            ' Any failure, such as a missing file, no table or no row, leaves Label2 empty. That
+            ' disables RadioButton1 and selects RadioButton2.
+            dsloc.ReadXml(SharedFunctions.SoftwarePath & "\loc.eal")
+            frm.Label2.Text = dsloc.Tables(0).Rows(0).Item(0).ToString
+        Catch ex As Exception
+            frm.Label2.Text = ""
+        End Try
+        If frm.Label2.Text = "" Then
+            frm.RadioButton1.Enabled = False
+            frm.RadioButton2.Checked = True
+        End If
+        If frm.ShowDialog = DialogResult.OK Then
+            If frm.RadioButton1.Checked = True Then
+                OpenCompany(frm.Label2.Text)
+            ElseIf frm.RadioButton2.Checked = True Then
+                Refresh()
+                MenuItem8_Click(Nothing, Nothing)
+            ElseIf frm.RadioButton3.Checked = True Then
+                MenuItem9_Click(Nothing, Nothing)
+            ElseIf frm.RadioButton4.Checked = True Then
+                MenuItem45_Click(Nothing, Nothing)
+            End If
+        End If
+        ' Checked after the dialog closes. UnNormalDPI is only ever set to True here.
+        If frm.Width <> 448 Then
+            UnNormalDPI = True
+        End If
+    End Sub
+
+    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
+        ' The main window closes only when CloseMDIChildren returns True.
+        If CloseMDIChildren() Then
+            Me.Close()
+        End If
+    End Sub
+
+    Public Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        IncomingMDIChild.SuspendLayout()
+        ' Only a hidden window is reset with NewPage and today's date. A visible one keeps what
+        ' the user typed. The same pattern is used for Outgoing, Transfers and General Journal.
+        If IncomingMDIChild.Visible = False Then
+            NormalizeMDIchild(IncomingMDIChild)
+            IncomingMDIChild.NewPage()
+            IncomingMDIChild.IncomingDateTimePicker.Value = Date.Today
+            IncomingMDIChild.Visible = True
+            AdjustMDIChildrenSize(IncomingMDIChild)
+            IncomingMDIChild.ActiveControl = IncomingMDIChild.IncomingDateTimePicker
+        End If
+        If IncomingMDIChild.WindowState = FormWindowState.Minimized Then
+            IncomingMDIChild.WindowState = FormWindowState.Normal
+        End If
+        IncomingMDIChild.BringToFront()
+        IncomingMDIChild.ResumeLayout()
+        ' Called after ResumeLayout so the list views see the final size.
+        IncomingMDIChild.ResizeListviews()
+    End Sub
+
+    Public Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        OutgoingMDIChild.SuspendLayout()
+        If OutgoingMDIChild.Visible = False Then
+            NormalizeMDIchild(OutgoingMDIChild)
+            OutgoingMDIChild.NewPage()
+            OutgoingMDIChild.IncomingDateTimePicker.Value = Date.Today
+            OutgoingMDIChild.Visible = True
+            AdjustMDIChildrenSize(OutgoingMDIChild)
+            OutgoingMDIChild.ActiveControl = OutgoingMDIChild.IncomingDateTimePicker
+        End If
+        If OutgoingMDIChild.WindowState = FormWindowState.Minimized Then
+            OutgoingMDIChild.WindowState = FormWindowState.Normal
+        End If
+        OutgoingMDIChild.BringToFront()
+        OutgoingMDIChild.ResumeLayout()
+        OutgoingMDIChild.ResizeListviews()
+    End Sub
+
+    Public Sub AssetTrans_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        AssetTransferMDIChild.SuspendLayout()
+        If AssetTransferMDIChild.Visible = False Then
+            NormalizeMDIchild(AssetTransferMDIChild)
+            AssetTransferMDIChild.NewPage()
+            AssetTransferMDIChild.IncomingDateTimePicker.Value = Date.Today
+            AssetTransferMDIChild.Visible = True
+            AdjustMDIChildrenSize(AssetTransferMDIChild)
+            AssetTransferMDIChild.ActiveControl = AssetTransferMDIChild.IncomingDateTimePicker
+        End If
+        If AssetTransferMDIChild.WindowState = FormWindowState.Minimized Then
+            AssetTransferMDIChild.WindowState = FormWindowState.Normal
+        End If
+        AssetTransferMDIChild.BringToFront()
+        AssetTransferMDIChild.ResumeLayout()
+        AssetTransferMDIChild.ResizeListviews()
+    End Sub
+
+    Public Sub GeneralJournal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        GeneralJournalMDIChild.SuspendLayout()
+        If GeneralJournalMDIChild.Visible = False Then
+            NormalizeMDIchild(GeneralJournalMDIChild)
+            GeneralJournalMDIChild.NewPage()
+            GeneralJournalMDIChild.IncomingDateTimePicker.Value = Date.Today
+            GeneralJournalMDIChild.Visible = True
+            AdjustMDIChildrenSize(GeneralJournalMDIChild)
+            GeneralJournalMDIChild.ActiveControl = GeneralJournalMDIChild.IncomingDateTimePicker
+        End If
+        If GeneralJournalMDIChild.WindowState = FormWindowState.Minimized Then
+            GeneralJournalMDIChild.WindowState = FormWindowState.Normal
+        End If
+        GeneralJournalMDIChild.BringToFront()
+        GeneralJournalMDIChild.ResumeLayout()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' The open report window is reused only when nothing is selected in its list and exactly
+        ' one report form is open. Otherwise a new ReportFrm is created. If ReportMDIChild is
+        ' Nothing, AndAlso stops before ListBox1 is read.
+        If Not IsNothing(ReportMDIChild) AndAlso ReportMDIChild.ListBox1.SelectedIndex = -1 AndAlso ReportFrm.GetOpenedForm.Count = 1 Then
+            NormalizeMDIchild(ReportMDIChild)
+        Else
+            ReportMDIChild = New ReportFrm
+            ReportMDIChild.MdiParent = Me
+            ReportMDIChild.WindowState = FormWindowState.Normal
+            AdjustMDIChildrenSize(ReportMDIChild)
+            ReportMDIChild.StartPosition = FormStartPosition.Manual
+            NormalizeMDIchild(ReportMDIChild)
+        End If
+    End Sub
+
+    Public Sub TaskList_Click()
+        TaskListMDIChild.SuspendLayout()
+        If TaskListMDIChild.Visible = False Then
+            NormalizeMDIchild(TaskListMDIChild)
+            TaskListMDIChild.Visible = True
+            AdjustMDIChildrenSize(TaskListMDIChild)
+        End If
+        If TaskListMDIChild.WindowState = FormWindowState.Minimized Then
+            TaskListMDIChild.WindowState = FormWindowState.Normal
+        End If
+        TaskListMDIChild.BringToFront()
+        TaskListMDIChild.ResumeLayout()
+        TaskListMDIChild.ListView1.AdjustColumns()
+    End Sub
+
+    Public Sub Search_Click()
+        SearchMDIChild.SuspendLayout()
+        If SearchMDIChild.Visible = False Then
+            NormalizeMDIchild(SearchMDIChild)
+            SearchMDIChild.Visible = True
+            AdjustMDIChildrenSize(SearchMDIChild)
+        End If
+        If SearchMDIChild.WindowState = FormWindowState.Minimized Then
+            SearchMDIChild.WindowState = FormWindowState.Normal
+        End If
+        SearchMDIChild.BringToFront()
+        SearchMDIChild.ResumeLayout()
+        SearchMDIChild.ListView1.AdjustColumns()
+    End Sub
+
+    Private Sub MenuItem64_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem64.Click
+        ' Toggles the navigator. Sizing happens before SuspendLayout.
+        If NavigatorMDIChild.Visible = False Then
+            NavigatorMDIChild.Visible = True
+            AdjustMDIChildrenSize(NavigatorMDIChild)
+            NavigatorMDIChild.SuspendLayout()
+            If NavigatorMDIChild.WindowState = FormWindowState.Minimized Then
+                NavigatorMDIChild.WindowState = FormWindowState.Normal
+            End If
+            NavigatorMDIChild.BringToFront()
+            NavigatorMDIChild.ResumeLayout()
+        Else
+            NavigatorMDIChild.Hide()
+        End If
+    End Sub
+
+    Public Sub MenuItem26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem26.Click, MenuItem30.Click, MenuItem24.Click
+        If SetupMDIChild.Visible = False Then
+            NormalizeMDIchild(SetupMDIChild)
+            SetupMDIChild.InitializeListView()
+            SetupMDIChild.ListBox1.SelectedIndex = 0
+            SetupMDIChild.Visible = True
+            AdjustMDIChildrenSize(SetupMDIChild)
+        Else
+            ' When already visible, only page 1 is switched to 0. Any other selected page is left
+            ' as it is.
+            If SetupMDIChild.ListBox1.SelectedIndex = 1 Then SetupMDIChild.ListBox1.SelectedIndex = 0
+        End If
+        If SetupMDIChild.WindowState = FormWindowState.Minimized Then
+            SetupMDIChild.WindowState = FormWindowState.Normal
+        End If
+        ' ActiveMdiChild is read before BringToFront, so this shows the title of whichever child
+        ' is active at that moment. It throws if no child is active.
+        StatusBar1.Panels(0).Text = ActiveMdiChild.Text
+        SetupMDIChild.BringToFront()
+    End Sub
+
+    Public Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click, MenuItem39.Click, MenuItem25.Click
+        Cursor = Cursors.WaitCursor
+        If SetupMDIChild.Visible = False Then
+            NormalizeMDIchild(SetupMDIChild)
+            SetupMDIChild.InitializeListView()
+            SetupMDIChild.ListBox1.SelectedIndex = 1
+            SetupMDIChild.Visible = True
+            AdjustMDIChildrenSize(SetupMDIChild)
+        Else
+            ' Mirror of MenuItem26_Click: only page 0 is switched to 1.
+            If SetupMDIChild.ListBox1.SelectedIndex = 0 Then SetupMDIChild.ListBox1.SelectedIndex = 1
+        End If
+        If SetupMDIChild.WindowState = FormWindowState.Minimized Then
+            SetupMDIChild.WindowState = FormWindowState.Normal
+        End If
+        StatusBar1.Panels(0).Text = ActiveMdiChild.Text
+        SetupMDIChild.BringToFront()
+        Cursor = Cursors.Default
+    End Sub
+
+    Public Sub MenuItem7_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click, MenuItem71.Click, MenuItem27.Click
+        Cursor = Cursors.WaitCursor
+        Button3_Click(sender, e)
+        ' Picking a report sets SelectedIndex, so the next report command fails the reuse test in
+        ' Button3_Click and opens another window. MenuItem21 to MenuItem31 repeat this with
+        ' indexes 1 to 5.
+        ReportMDIChild.ListBox1.SelectedIndex = 0
+        ReportMDIChild.Visible = True
+        AdjustMDIChildrenSize(ReportMDIChild)
+        If ReportMDIChild.WindowState = FormWindowState.Minimized Then
+            ReportMDIChild.WindowState = FormWindowState.Normal
+        End If
+        ReportMDIChild.BringToFront()
+        Cursor = Cursors.Default
+    End Sub
+
+    Public Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem21.Click, MenuItem72.Click, MenuItem28.Click
+        Cursor = Cursors.WaitCursor
+        Button3_Click(sender, e)
+        ReportMDIChild.ListBox1.SelectedIndex = 1
+        ReportMDIChild.Visible = True
+        AdjustMDIChildrenSize(ReportMDIChild)
+        If ReportMDIChild.WindowState = FormWindowState.Minimized Then
+            ReportMDIChild.WindowState = FormWindowState.Normal
+        End If
+        ReportMDIChild.BringToFront()
+        Cursor = Cursors.Default
+    End Sub
+
+    Public Sub MenuItem32_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem32.Click, MenuItem73.Click, MenuItem37.Click
+        Cursor = Cursors.WaitCursor
+        Button3_Click(sender, e)
+        ReportMDIChild.ListBox1.SelectedIndex = 2
+        ReportMDIChild.Visible = True
+        AdjustMDIChildrenSize(ReportMDIChild)
+        If ReportMDIChild.WindowState = FormWindowState.Minimized Then
+            ReportMDIChild.WindowState = FormWindowState.Normal
+        End If
+        ReportMDIChild.BringToFront()
+        Cursor = Cursors.Default
+    End Sub
+
+    Public Sub MenuItem33_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem33.Click, MenuItem74.Click, MenuItem78.Click
+        Cursor = Cursors.WaitCursor
+        Button3_Click(sender, e)
+        ReportMDIChild.ListBox1.SelectedIndex = 3
+        ReportMDIChild.Visible = True
+        AdjustMDIChildrenSize(ReportMDIChild)
+        If ReportMDIChild.WindowState = FormWindowState.Minimized Then
+            ReportMDIChild.WindowState = FormWindowState.Normal
+        End If
+        ReportMDIChild.BringToFront()
+        Cursor = Cursors.Default
+    End Sub
+
+    Public Sub MenuItem34_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem34.Click, MenuItem75.Click, MenuItem79.Click
+        Cursor = Cursors.WaitCursor
+        Button3_Click(sender, e)
+        ReportMDIChild.ListBox1.SelectedIndex = 4
+        ReportMDIChild.Visible = True
+        AdjustMDIChildrenSize(ReportMDIChild)
+        If ReportMDIChild.WindowState = FormWindowState.Minimized Then
+            ReportMDIChild.WindowState = FormWindowState.Normal
+        End If
+        ReportMDIChild.BringToFront()
+        Cursor = Cursors.Default
+    End Sub
+
+    Public Sub MenuItem31_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem31.Click, MenuItem76.Click, MenuItem81.Click
+        Cursor = Cursors.WaitCursor
+        Button3_Click(sender, e)
+        ReportMDIChild.ListBox1.SelectedIndex = 5
+        ReportMDIChild.Visible = True
+        AdjustMDIChildrenSize(ReportMDIChild)
+        If ReportMDIChild.WindowState = FormWindowState.Minimized Then
+            ReportMDIChild.WindowState = FormWindowState.Normal
+        End If
+        ReportMDIChild.BringToFront()
+        Cursor = Cursors.Default
+    End Sub
+
+    Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
+        ' Each case number is the button's position in ToolBar1. Moving a button changes which
+        ' command it runs. Indexes past 13 do nothing.
+        Select Case ToolBar1.Buttons.IndexOf(e.Button)
+            Case 0
+                MenuItem8_Click(sender, e)
+            Case 1
+                MenuItem9_Click(sender, e)
+            Case 2
+                Button1_Click(sender, e)
+            Case 3
+                Button2_Click(sender, e)
+            Case 4
+                AssetTrans_Click(sender, e)
+            Case 5
+                GeneralJournal_Click(sender, e)
+            Case 6
+                MenuItem7_Click_1(sender, e)
+            Case 7
+                TaskList_Click()
+            Case 8
+                MenuItem26_Click(sender, e)
+            Case 9
+                MenuItem44_Click(sender, e)
+            Case 10
+                MenuItem45_Click(sender, e)
+            Case 11
+                ' Unlike MenuItem64_Click, this only shows the navigator and never hides it.
+                If NavigatorMDIChild.Visible = False Then NavigatorMDIChild.Show()
+                NavigatorMDIChild.SuspendLayout()
+                If NavigatorMDIChild.WindowState = FormWindowState.Minimized Then
+                    NavigatorMDIChild.WindowState = FormWindowState.Normal
+                End If
+                AdjustMDIChildrenSize(NavigatorMDIChild) : NavigatorMDIChild.BringToFront() : NavigatorMDIChild.ResumeLayout()
+            Case 12
+                Search_Click()
+            Case 13
+                MenuItem18_Click(sender, e)
+        End Select
+    End Sub
+    ''' <summary>
+    ''' Resizes MDI children to fill the area beside Panel1 and below the toolbar. The fill size is
+    ''' Me.Width - x - 18 wide and ClientSize.Height - StatusBar1.Height - i - 8 high. For example,
+    ''' with Width 1024, Panel1 150 wide, ClientSize.Height 700, status bar 22 and ToolBarHeight 28,
+    ''' that is 856 by 642. Passing Nothing fills every child and moves it to 0,0.
+    ''' </summary>
+    Public Sub AdjustMDIChildrenSize(ByVal sender As Object)
+        Dim i As Integer
+        Dim x As Integer
+        If Panel1.Visible = True Then x = Panel1.Width Else x = 0
+        If ToolBar1.Visible = True Then i = ToolBarHeight Else i = 0
+        If sender Is Nothing Then
+            For Each oform As Form In Me.MdiChildren
+                oform.Left = 0
+                oform.Top = 0
+                oform.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
+            Next
+        Else
+            ' Option Strict is Off, so sender is late bound and must expose lastsize and
+            ' lastlocation, or this throws at run time. A lastsize of 0 by 0 means the child was
+            ' never sized, so it gets the full area.
+            If sender.lastsize.height = 0 And sender.lastsize.width = 0 Then
+                sender.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
+                sender.left = 0 : sender.top = 0
+            Else
+                ' The child is refitted only when its saved size is larger than the area in both
+                ' height and width. If it is larger in just one of them, the saved size and
+                ' location are restored unchanged.
+                If sender.lastsize.height > ClientSize.Height - StatusBar1.Height - i - 8 And sender.lastsize.width > Me.Width - x - 18 Then
+                    sender.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
+                    sender.left = 0 : sender.top = 0
+                Else
+                    sender.size = sender.lastsize
+                    sender.location = sender.lastlocation
+                End If
+            End If
+        End If
+    End Sub
+End Class

@@ -97,7 +97,7 @@ Partial Public Class MainFrm
                        "Please purchase DoMy Accounting.", 48)
                 ret = frm.ShowDialog
             Else
-                If (New WelcomeFrm).ShowDialog = DialogResult.No Then
+                If (New WelcomeFrm).ShowDialog = DialogResult.Yes Then
                     ret = frm.ShowDialog
                 End If
             End If
@@ -172,7 +172,7 @@ Partial Public Class MainFrm
         End If
     End Sub
 
-    Public Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click, MenuItem59.Click
         IncomingMDIChild.SuspendLayout()
         ' Only a hidden window is reset with NewPage and today's date. A visible one keeps what
         ' the user typed. The same pattern is used for Outgoing, Transfers and General Journal.
@@ -193,7 +193,7 @@ Partial Public Class MainFrm
         IncomingMDIChild.ResizeListviews()
     End Sub
 
-    Public Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click, MenuItem60.Click
         OutgoingMDIChild.SuspendLayout()
         If OutgoingMDIChild.Visible = False Then
             NormalizeMDIchild(OutgoingMDIChild)
@@ -211,7 +211,7 @@ Partial Public Class MainFrm
         OutgoingMDIChild.ResizeListviews()
     End Sub
 
-    Public Sub AssetTrans_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub AssetTrans_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click, MenuItem63.Click
         AssetTransferMDIChild.SuspendLayout()
         If AssetTransferMDIChild.Visible = False Then
             NormalizeMDIchild(AssetTransferMDIChild)
@@ -229,7 +229,7 @@ Partial Public Class MainFrm
         AssetTransferMDIChild.ResizeListviews()
     End Sub
 
-    Public Sub GeneralJournal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub GeneralJournal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem40.Click, MenuItem66.Click
         GeneralJournalMDIChild.SuspendLayout()
         If GeneralJournalMDIChild.Visible = False Then
             NormalizeMDIchild(GeneralJournalMDIChild)
@@ -262,7 +262,7 @@ Partial Public Class MainFrm
         End If
     End Sub
 
-    Public Sub TaskList_Click()
+    Public Sub TaskList_Click() Handles MenuItem48.Click
         TaskListMDIChild.SuspendLayout()
         If TaskListMDIChild.Visible = False Then
             NormalizeMDIchild(TaskListMDIChild)
@@ -277,7 +277,7 @@ Partial Public Class MainFrm
         TaskListMDIChild.ListView1.AdjustColumns()
     End Sub
 
-    Public Sub Search_Click()
+    Public Sub Search_Click() Handles MenuItem49.Click
         SearchMDIChild.SuspendLayout()
         If SearchMDIChild.Visible = False Then
             NormalizeMDIchild(SearchMDIChild)
@@ -507,5 +507,135 @@ Partial Public Class MainFrm
                 End If
             End If
         End If
+    End Sub
+
+    Private Sub MainFrm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        StartProgram()
+    End Sub
+
+    ''' <summary>
+    ''' Another process of the same name, or Nothing.
+    ''' </summary>
+    Private Function GetRunningInstance(ByVal processName As String) As Process
+        For Each p As Process In Process.GetProcessesByName(processName)
+            If p.Id <> Process.GetCurrentProcess.Id Then Return p
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' A maximized active child would make the child about to be shown open maximized too, so it
+    ''' is brought back to Normal first and the size from AdjustMDIChildrenSize takes effect.
+    ''' </summary>
+    Public Sub NormalizeMDIchild(ByVal child As Form)
+        If Not IsNothing(ActiveMdiChild) AndAlso ActiveMdiChild.WindowState = FormWindowState.Maximized Then
+            ActiveMdiChild.WindowState = FormWindowState.Normal
+        End If
+        child.WindowState = FormWindowState.Normal
+    End Sub
+
+    Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem18.Click
+        Help.ShowHelp(Me, SoftwarePath & "\DoMyAccountingHelp.chm", HelpNavigator.TableOfContents)
+    End Sub
+
+    ''' <summary>
+    ''' KeyPreview is set, so F1 pressed in a child window, or sent by its Help button, opens the help
+    ''' here.
+    ''' </summary>
+    Private Sub MainFrm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+        If e.KeyValue = Keys.F1 Then
+            MenuItem18_Click(sender, e)
+        End If
+    End Sub
+
+    Private Sub MenuItem1_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Popup
+        MenuItem15.Enabled = TAccountList.getObjects().Count > 0
+        MenuItem44.Enabled = TAccountList.getObjects().Count > 0
+    End Sub
+
+    ''' <summary>
+    ''' The entry windows exist only while a company is open, and only an entry window can delete
+    ''' its transaction.
+    ''' </summary>
+    Private Sub MenuItem14_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem14.Popup
+        For Each item As MenuItem In MenuItem14.MenuItems
+            item.Enabled = TAccountList.getObjects().Count > 0
+        Next
+        MenuItem41.Enabled = TypeOf ActiveMdiChild Is JournalEntryFrm Or TypeOf ActiveMdiChild Is GeneralJournalFrm
+    End Sub
+
+    Private Sub MenuItem41_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem41.Click
+        ActiveMdiChild.DeleteTransaction()
+    End Sub
+
+    Private Sub MenuItem51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem51.Click
+        Dim calculator As New CalculatorForm
+        calculator.ShowDialog()
+    End Sub
+
+    Private Sub MenuItem52_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem52.Click
+        Dim frm As New RegisterationFrm
+        frm.ShowDialog()
+    End Sub
+
+    Private Sub MenuItem55_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem55.Click
+        LayoutMdi(MdiLayout.Cascade)
+    End Sub
+
+    Private Sub MenuItem56_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem56.Click
+        LayoutMdi(MdiLayout.TileHorizontal)
+    End Sub
+
+    Private Sub MenuItem57_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem57.Click
+        LayoutMdi(MdiLayout.TileVertical)
+    End Sub
+
+    Private Sub MenuItem58_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem58.Click
+        LayoutMdi(MdiLayout.ArrangeIcons)
+    End Sub
+
+    ''' <summary>
+    ''' Each item runs the command of its toolbar button. Reports and Setup show their popups beside
+    ''' the item, which keeps its highlight while the popup is open.
+    ''' </summary>
+    Private Sub ListView2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView2.Click
+        Dim pos As Point = ListView2.PointToClient(Control.MousePosition)
+        Dim item As ListViewItem = ListView2.GetItemAt(pos.X, pos.Y)
+        If IsNothing(item) Then Return
+        Select Case item.Index
+            Case 0
+                Button1_Click(sender, e)
+            Case 1
+                Button2_Click(sender, e)
+            Case 2
+                AssetTrans_Click(sender, e)
+            Case 3
+                GeneralJournal_Click(sender, e)
+            Case 4
+                ContextMenu1.Show(ListView2, New Point(ListView2.Width, item.Bounds.Top))
+            Case 5
+                TaskList_Click()
+            Case 6
+                ContextMenu2.Show(ListView2, New Point(ListView2.Width, item.Bounds.Top))
+            Case 7
+                Search_Click()
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Leaving the list clears the hover colours that MouseMove set.
+    ''' </summary>
+    Private Sub ListView2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView2.MouseLeave
+        For Each item As ListViewItem In ListView2.Items
+            item.ForeColor = ListView2.ForeColor
+            item.BackColor = ListView2.BackColor
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' As with the navigation list, focus is moved off the panel's button.
+    ''' </summary>
+    Private Sub Button5_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button5.GotFocus
+        Label2.Focus()
     End Sub
 End Class

@@ -850,14 +850,14 @@ Public Class JournalEntryFrm
                 TransactionList.Item(j)("AuditTrailNo") = AuditTrailNo
                 TransactionList.Item(j)("Deleted") = DeletedFlag
 
-                AuditTrailTable.Rows.Add(TransactionList.Item(j))
+                AuditTrailTable.Rows.Add(CType(TransactionList.Item(j), DataRow))
             Next
 
             For j = 0 To AuditTrailList.Count - 1
                 AuditTrailList.Item(j)("OriginalFlag") = "C"
                 AuditTrailList.Item(j)("AuditTrailNo") = AuditTrailNo
                 
-                AuditTrailTable.Rows.Add(AuditTrailList.Item(j))
+                AuditTrailTable.Rows.Add(CType(AuditTrailList.Item(j), DataRow))
             Next
         End If
         TransModifiedFlag = False

@@ -565,7 +565,7 @@ Partial Public Class MainFrm
     End Sub
 
     Private Sub MenuItem41_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem41.Click
-        ActiveMdiChild.DeleteTransaction()
+        CObj(ActiveMdiChild).DeleteTransaction()
     End Sub
 
     Private Sub MenuItem51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem51.Click

@@ -126,7 +126,7 @@ Public Class ComboboxListView
 
     End Sub
 
-    Public Sub AddHeader(ByRef header As TAccountHeader, ByVal RowIndex As Integer)
+    Public Sub AddHeader(ByRef header As TAccountHeader, Optional ByVal RowIndex As Integer = -1)
         Dim NewIndex As Integer
         Dim margin As Integer
 

@@ -1,0 +1,3 @@
+Public Class AboutFrm
+
+End Class

@@ -1,0 +1,3 @@
+Public Class auditTrail
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+End Class

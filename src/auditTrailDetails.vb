@@ -1,0 +1,3 @@
+Public Class auditTrailDetails
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+End Class

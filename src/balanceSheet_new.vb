@@ -1,0 +1,3 @@
+Public Class balanceSheet_new
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+End Class

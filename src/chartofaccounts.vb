@@ -1,0 +1,3 @@
+Public Class chartofaccounts
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+End Class

@@ -1,0 +1,3 @@
+Public Class generalJournal
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+End Class

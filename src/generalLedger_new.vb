@@ -1,0 +1,3 @@
+Public Class generalLedger_new
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+End Class

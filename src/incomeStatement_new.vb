@@ -1,0 +1,3 @@
+Public Class incomeStatement_new
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+End Class

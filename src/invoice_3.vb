@@ -1,0 +1,3 @@
+Public Class invoice_3
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+End Class

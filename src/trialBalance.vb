@@ -1,0 +1,3 @@
+Public Class trialBalance
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+End Class

@@ -76,7 +76,6 @@ Partial Class AccountSetupFrm
         'Button1
         '
         Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Button1.Location = New System.Drawing.Point(208, 249)
         Me.Button1.Name = "Button1"
         Me.Button1.TabIndex = 1

@@ -339,8 +339,8 @@ Public Class AccountSetupFrm
     End Sub
 
     ''' <summary>
-    ''' Button1's DialogResult is OK, so the dialog closes after this handler unless DialogResult is
-    ''' reset to None. Every rejection path does that.
+    ''' The dialog closes with OK at the end of a successful save. Every rejection path leaves
+    ''' DialogResult at None, so the dialog stays open.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim tmpTotalAccountNumber, searchResultString As String
@@ -456,6 +456,7 @@ Public Class AccountSetupFrm
 
         ' Cleared so the Closing prompt does not ask again after a successful save.
         dataChanged = False
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 

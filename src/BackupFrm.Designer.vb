@@ -111,7 +111,6 @@ Partial Class BackupFrm
         'Button1
         '
         Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Button1.Location = New System.Drawing.Point(322, 162)
         Me.Button1.Name = "Button1"
         Me.Button1.TabIndex = 3

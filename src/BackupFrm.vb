@@ -38,8 +38,7 @@ Public Class BackupFrm
         If SharedFunctions.FormatCompanyName(TextBox1.Text.Trim).length() < TextBox1.Text.Trim.Length() Then
             System.Windows.Forms.MessageBox.Show("File name contains invalid character!", _
         "Backup", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            ' Button1 has DialogResult OK, so resetting it to None keeps the dialog open after the
-            ' warning.
+            ' The dialog closes with OK only after a backup, so it stays open after the warning.
             Me.DialogResult = System.Windows.Forms.DialogResult.None
         Else
             If System.IO.Directory.Exists(TextBox2.Text.Trim) Then
@@ -67,6 +66,7 @@ Public Class BackupFrm
 
                         zipFiles(strTmp, TextBox2.Text.Trim & TextBox1.Text.Trim)
                         MainFrm.getSingletonObject.Cursor = Cursors.Default
+                        Me.DialogResult = System.Windows.Forms.DialogResult.OK
                     Else
                         Me.DialogResult = System.Windows.Forms.DialogResult.None
                     End If
@@ -80,6 +80,7 @@ Public Class BackupFrm
 
                     zipFiles(strTmp, TextBox2.Text.Trim & TextBox1.Text.Trim)
                     MainFrm.getSingletonObject.Cursor = Cursors.Default
+                    Me.DialogResult = System.Windows.Forms.DialogResult.OK
                 End If
             Else
                 System.Windows.Forms.MessageBox.Show("Path '" & TextBox2.Text.Trim & "' does not exist!")

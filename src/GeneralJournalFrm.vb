@@ -104,6 +104,8 @@ Public Class GeneralJournalFrm
     End Structure
 
     Private Sub SetHeaderFontStyle()
+        ' The header font goes through user32 and gdi32, which only Windows has.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return
         Dim hWEnd As Long
         Dim hWnd As Integer
         Dim hFont As Long

@@ -75,6 +75,8 @@ Public Class JournalEntryFrm
     ''' before a new one is created, so repeated calls keep only one font alive.
     ''' </summary>
     Private Sub SetHeaderFontStyle()
+        ' The header font goes through user32 and gdi32, which only Windows has.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return
         'Declare Needed Variables
         Dim ColHdr_hWnd As Long, header As LogFont
         Dim Return_Data As Long, Return_Data1 As Long, i As Long

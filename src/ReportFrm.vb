@@ -982,7 +982,7 @@ Public Class ReportFrm
         ' Accounts whose number starts with 2, 3 or 5 keep a credit balance: balance = credit -
         ' debit. All others use debit - credit. For example, 300 credit and 100 debit gives 200 on
         ' a 5xxx account and -200 on a 1xxx account.
-        If node.Attributes.Item("Number").InnerText.Chars(0) = "2" Or node.Attributes.Item("Number").InnerText.Chars(0) = "3" Or node.Attributes.Item("Number").InnerText.Chars(0) = "5" Then
+        If node.Attributes("Number").InnerText.Chars(0) = "2" Or node.Attributes("Number").InnerText.Chars(0) = "3" Or node.Attributes("Number").InnerText.Chars(0) = "5" Then
             oppBalance = True
         End If
 
@@ -1000,13 +1000,13 @@ Public Class ReportFrm
 
         If Not node.ParentNode.ParentNode.ParentNode Is AccountList.Doc Then
             tLine = New ListViewItem
-            tLine.Text = Space(4 * noCBA) & node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText
+            tLine.Text = Space(4 * noCBA) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText
             tLine.Font = BoldFont
             tLine.SubItems.Add("")
             tLine.SubItems.Add("")
             tLine.SubItems.Add("")
 
-            Balance = SharedFunctions.GetTotalBalance(node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText, BeginingBalanceTBL)
+            Balance = SharedFunctions.GetTotalBalance(node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText, BeginingBalanceTBL)
 
             If oppBalance Then
                 Balance = -Balance
@@ -1033,7 +1033,7 @@ Public Class ReportFrm
         Dim tempNode As Xml.XmlNode
 
         'Select all the transactions under this account node by using acc. no.
-        tarray = tbl.Select("AccNo = '" & node.Attributes.Item("Number").InnerText & "'")
+        tarray = tbl.Select("AccNo = '" & node.Attributes("Number").InnerText & "'")
 
         'Loop thru the childrennode list to find sub-account below this account
         '  if no sub account is found then add this account number, name and transactions to view
@@ -1055,12 +1055,12 @@ Public Class ReportFrm
             If tarray.Length > 0 Then
                 tLine = New ListViewItem
                 tLine.Font = BoldFont
-                tLine.Text = Space(4 * level) & node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText & " Other"
+                tLine.Text = Space(4 * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Other"
                 tLine.SubItems.Add("")
                 tLine.SubItems.Add("")
                 tLine.SubItems.Add("")
 
-                otherBalance = SharedFunctions.GetBalance(node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText, BeginingBalanceTBL)
+                otherBalance = SharedFunctions.GetBalance(node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText, BeginingBalanceTBL)
                 If oppBalance Then
                     otherBalance = -otherBalance
                 End If
@@ -1105,7 +1105,7 @@ Public Class ReportFrm
                 AddLine(tempList)
                 tLine = New ListViewItem
                 tLine.Font = BoldFont
-                tLine.Text = Space(4 * level) & node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText & " Other Total"
+                tLine.Text = Space(4 * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Other Total"
                 tLine.SubItems.Add("")
                 tLine.SubItems.Add(SharedFunctions.FormatNumberString(otherDebitTotal))
                 tLine.SubItems.Add(SharedFunctions.FormatNumberString(otherCreditTotal))
@@ -1172,7 +1172,7 @@ Public Class ReportFrm
         'Add the Control account total balance
         If Not node.ParentNode.ParentNode.ParentNode Is AccountList.Doc Then
 
-            If ShowInactiveAccount = False And ListView1.Items.Item(ListView1.Items.Count - 1).Text = Space(4 * noCBA) & node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText And (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count < 5 Or (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count = 5 AndAlso ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Item(4).Text = "")) Then
+            If ShowInactiveAccount = False And ListView1.Items.Item(ListView1.Items.Count - 1).Text = Space(4 * noCBA) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText And (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count < 5 Or (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count = 5 AndAlso ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Item(4).Text = "")) Then
                 ListView1.Items.Item(ListView1.Items.Count - 1).Remove()
                 PrintTable.Rows.RemoveAt(PrintTable.Rows.Count - 1)
             Else
@@ -1187,7 +1187,7 @@ Public Class ReportFrm
 
                 AddLine(tempList)
                 tLine = New ListViewItem
-                tLine.Text = Space(4 * noCBA) & node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText & " Total"
+                tLine.Text = Space(4 * noCBA) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Total"
                 tLine.Font = BoldFont
 
                 tLine.SubItems.Add("")
@@ -1241,8 +1241,8 @@ Public Class ReportFrm
 
         tLine = New ListViewItem
 
-        tLine.Text = Space(4 * level) & node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText
-        tempString = Space(4 * level) & " " & node.Attributes.Item("Name").InnerText
+        tLine.Text = Space(4 * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText
+        tempString = Space(4 * level) & " " & node.Attributes("Name").InnerText
         tempRow = PrintTable.NewRow()
         tempRow.Item("Account") = tempString
 
@@ -1253,7 +1253,7 @@ Public Class ReportFrm
 
         ' Uses the same sign rule as the general ledger, so amounts on 2xxx, 3xxx and 5xxx
         ' accounts show as positive when the credits are larger.
-        If node.Attributes.Item("Number").InnerText.Chars(0) = "2" Or node.Attributes.Item("Number").InnerText.Chars(0) = "3" Or node.Attributes.Item("Number").InnerText.Chars(0) = "5" Then
+        If node.Attributes("Number").InnerText.Chars(0) = "2" Or node.Attributes("Number").InnerText.Chars(0) = "3" Or node.Attributes("Number").InnerText.Chars(0) = "5" Then
             tAccBalance = -tAccBalance
             tAccTotal = -tAccTotal
         End If
@@ -1262,7 +1262,7 @@ Public Class ReportFrm
         ' RetainedEarning is non-zero, the total and the balance differ and 3100 is always broken
         ' out. For example, own balance 1,000 plus 250 gives a total of 1,250, which produces an
         ' "Other" row of 1,000, the retained earnings row, and a Total of 1,250.
-        If node.Attributes.Item("Number").InnerText = "3100" And Val(RetainedEarning) <> 0 Then
+        If node.Attributes("Number").InnerText = "3100" And Val(RetainedEarning) <> 0 Then
             tAccTotal = tAccTotal + Val(RetainedEarning)
         End If
 
@@ -1292,8 +1292,8 @@ Public Class ReportFrm
 
                 If tAccBalance <> 0 Then
                     tLine = New ListViewItem
-                    tLine.Text = Space(4 * level) & node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText & " Other"
-                    tempString = Space(4 * level) & " " & node.Attributes.Item("Name").InnerText & " Other"
+                    tLine.Text = Space(4 * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Other"
+                    tempString = Space(4 * level) & " " & node.Attributes("Name").InnerText & " Other"
                     tLine.SubItems.Add(SharedFunctions.FormatNumberString(tAccBalance))
                     tLine.Tag = "1"
                     ListView1.Items.Add(tLine)
@@ -1304,7 +1304,7 @@ Public Class ReportFrm
                     tempRow.Item("Format") = ""
                     PrintTable.Rows.Add(tempRow)
                 End If
-                If node.Attributes.Item("Number").InnerText = "3100" And Val(RetainedEarning) <> 0 Then
+                If node.Attributes("Number").InnerText = "3100" And Val(RetainedEarning) <> 0 Then
                     tLine = New ListViewItem
                     ' The indent is a fixed eight spaces, whatever level 3100 sits at.
                     tLine.Text = Space(8) & "3101 Retained Earning (Deficit)"
@@ -1320,8 +1320,8 @@ Public Class ReportFrm
                 End If
                 AddLine(tempArrList)
                 tLine = New ListViewItem
-                tLine.Text = Space(4 * (level - 1)) & node.Attributes.Item("Number").InnerText & " " & node.Attributes.Item("Name").InnerText & " Total"
-                tempString = Space(4 * (level - 1)) & " " & node.Attributes.Item("Name").InnerText & " Total"
+                tLine.Text = Space(4 * (level - 1)) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Total"
+                tempString = Space(4 * (level - 1)) & " " & node.Attributes("Name").InnerText & " Total"
                 tLine.SubItems.Add(SharedFunctions.FormatNumberString(tAccTotal))
                 ListView1.Items.Add(tLine)
 

@@ -688,7 +688,6 @@ Partial Class SetupForm
         'Button1
         '
         Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Button1.Location = New System.Drawing.Point(308, 318)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(84, 20)

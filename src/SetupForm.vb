@@ -905,8 +905,12 @@ Public Class SetupForm
         If Button1.Text = "Print && Export" Then
             PrintChartOfAccount()
         Else
-            ' Button1's designer DialogResult is OK. It is reset to None when the save fails.
-            If SaveCompanyInfo() Then Me.Close() Else DialogResult = Windows.Forms.DialogResult.None
+            ' A successful save closes the dialog with OK. Button1 has no DialogResult of its own, as
+            ' Mono would close the dialog before this handler runs.
+            If SaveCompanyInfo() Then
+                DialogResult = Windows.Forms.DialogResult.OK
+                Me.Close()
+            End If
         End If
     End Sub
 

@@ -206,7 +206,6 @@ Partial Class TaskSetupFrm
         'Button1
         '
         Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.DialogResult = System.Windows.Forms.DialogResult.Yes
         Me.Button1.Location = New System.Drawing.Point(456, 329)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(64, 23)

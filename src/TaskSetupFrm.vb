@@ -83,8 +83,8 @@ Public Class TaskSetupFrm
         Dim foundRow As DataRow()
         If Trim(TextBox1.Text) = "" Then
             MessageBox.Show("You must enter a Subject.", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            ' Button1 closes with Yes by default. Resetting to None keeps the dialog open after a
-            ' failed check.
+            ' The dialog closes with Yes only at the end of a successful save, so it stays open
+            ' after a failed check.
             DialogResult = 0
             Exit Sub
         End If
@@ -244,6 +244,7 @@ Public Class TaskSetupFrm
             lObj.ForeColor = SystemColors.WindowText
             vObj.ForeColor = SystemColors.WindowText
         End If
+        DialogResult = DialogResult.Yes
     End Sub
 
     ''' <summary>

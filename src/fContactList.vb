@@ -452,7 +452,7 @@ Public Class TAccountHeader : Inherits ComboBox
         Transactions.Add(item)
     End Sub
 
-    Public Sub DelTransaction(ByRef item As ListViewItem)
+    Public Sub DelTransaction(ByVal item As ListViewItem)
         Transactions.Remove(item)
     End Sub
 

@@ -152,7 +152,7 @@ Public Class ComboboxListView
         End If
 
     End Sub
-    Public Sub AddHeaderTransaction(ByVal index As Integer, ByRef item As ListViewItem)
+    Public Sub AddHeaderTransaction(ByVal index As Integer, ByVal item As ListViewItem)
         '20/09
         Headers(index).AddTransaction(item)
     End Sub
@@ -160,7 +160,7 @@ Public Class ComboboxListView
     ''' Must run before the row is removed, because it reads item.Index and removes the tax rows
     ''' that follow. The item itself is not removed here; the caller does that.
     ''' </summary>
-    Public Sub DelHeaderTransaction(ByVal index As Integer, ByRef item As ListViewItem)
+    Public Sub DelHeaderTransaction(ByVal index As Integer, ByVal item As ListViewItem)
         Dim row As Integer
         'Putting the deleted transaction in deletetransaction list
         row = item.Index + 1
@@ -490,6 +490,13 @@ Public Class ComboboxListView
             JumpFlag = 2
         End If
         cbCombobox.Visible = False
+    End Sub
+    ''' <summary>
+    ''' Windows moves the focus off an editor it hides, which raises the editor's Leave. Mono
+    ''' keeps the focus on it, so the list takes the focus here and Leave is raised the same way.
+    ''' </summary>
+    Private Sub Editor_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbCombobox.VisibleChanged, cbTextbox.VisibleChanged, cbButton.VisibleChanged, cbCheckBox.VisibleChanged
+        If Not sender.Visible AndAlso sender.Focused Then Me.Focus()
     End Sub
     '*****************************************
     '   which happens last
@@ -962,10 +969,16 @@ Public Class ComboboxListView
 
     ''' <summary>
     ''' Focusing the grid is how editing ends. Every editor is hidden, and each hidden editor raises
-    ''' its Leave.
+    ''' its Leave. Mono raises GotFocus even after an editor's Leave handler has opened the next
+    ''' cell; that editor is visible again and gets the focus back.
     ''' </summary>
     Private Sub ComboboxListView_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles Me.GotFocus
-
+        For Each editor As Control In New Control() {cbCombobox, cbTextbox, cbButton, cbCheckBox}
+            If editor.Visible Then
+                editor.Focus()
+                Exit Sub
+            End If
+        Next
         HideInputBoxes()
 
 
@@ -988,9 +1001,16 @@ Public Class ComboboxListView
         Me.cbCheckBox.Visible = False
     End Sub
 
+    ''' <summary>
+    ''' Mono raises LostFocus after Leave, whose handler may have opened the next cell in the same
+    ''' box, so the box is hidden only if it still lacks the focus once the focus has settled.
+    ''' </summary>
     Private Sub cbTextbox_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles cbTextbox.LostFocus
-        Me.cbTextbox.Visible = False
+        BeginInvoke(New MethodInvoker(AddressOf HideUnfocusedTextbox))
+    End Sub
 
+    Private Sub HideUnfocusedTextbox()
+        If Not cbTextbox.Focused Then Me.cbTextbox.Visible = False
     End Sub
 End Class
 End Namespace

@@ -70,7 +70,6 @@ Public Class TransactSinkGridView
                 Coll = Items
                 Item = Coll.Item(curRow)
                 AddHeaderTransaction(GetActiveHeaderIndex(curRow), Item)
-                Coll.Item(curRow) = Item
                 ' Update the Balance field
                 If ParentWindowType = "G" Then
                     ' A positive balance goes into column 2. A negative balance goes into column 1
@@ -133,7 +132,6 @@ Public Class TransactSinkGridView
                     coll = Items
                     item = coll.Item(row + 1)
                     DelHeaderTransaction(GetActiveHeaderIndex(row + 1), item)
-                    coll.Item(row + 1) = item
                     DelRow(row + 1)
                 End If
             Next
@@ -155,7 +153,7 @@ Public Class TransactSinkGridView
 
         ' Loop through the tax rows to compare and delete nonexistent tax rows
         For i = 1 To 3
-            If Not IsNothing(Attvalue.Attributes.Item("Tax" & i)) AndAlso Attvalue.Attributes.Item("Tax" & i).InnerText = "Y" Then
+            If Not IsNothing(Attvalue.Attributes("Tax" & i)) AndAlso Attvalue.Attributes("Tax" & i).InnerText = "Y" Then
                 ' TaxCount counts the enabled taxes so far, so a missing tax row is inserted at
                 ' row + TaxCount and tax rows stay in 2201, 2202, 2203 order. For example, with
                 ' Tax1 and Tax3 enabled and only the 2201 row present, the 2203 row goes in at row
@@ -190,7 +188,6 @@ Public Class TransactSinkGridView
                     coll = Items
                     item = coll.Item(row + TaxCount)
                     AddHeaderTransaction(GetActiveHeaderIndex(row + TaxCount), item)
-                    coll.Item(row + TaxCount) = item
                     ' Subitems keep their own styles. The tax colors set on the item are what
                     ' OnMouseUp and JumpToNextCell compare against.
                     Items(row + TaxCount).UseItemStyleForSubItems = False
@@ -215,7 +212,6 @@ Public Class TransactSinkGridView
                         coll = Items
                         item = coll.Item(row + j)
                         DelHeaderTransaction(GetActiveHeaderIndex(row + j), item)
-                        coll.Item(row + j) = item
                         DelRow(row + j)
                         Exit For
                     End If

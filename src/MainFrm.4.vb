@@ -58,11 +58,10 @@ Partial Public Class MainFrm
     Private Sub InitializeChildren()
         MS_JET.MsJetDetection()
         ListView1.ParentWindowType = "T1"
-        ' Assumes the first argument contains a backslash. If it does not, LastIndexOf gives -1
-        ' and Substring throws. For example, "C:\App\bin\x.exe" becomes "C:\App\bin" and then
-        ' "C:\App".
+        ' The path is cut at its last backslash, or slash where Mono hands one. For example,
+        ' "C:\App\bin\x.exe" becomes "C:\App\bin" and then "C:\App".
         Dim path As String = Environment.GetCommandLineArgs()(0).Trim
-        path = path.Substring(0, path.LastIndexOf("\"))
+        path = path.Substring(0, path.LastIndexOfAny("\/".ToCharArray()))
         SharedFunctions.SoftwarePath = path
         If SharedFunctions.SoftwarePath.EndsWith("\bin") = True Then
             SharedFunctions.SoftwarePath = SharedFunctions.SoftwarePath.Replace("\bin", "")

@@ -1,0 +1,34 @@
+''' <summary>
+''' The program as its Sub Main starts it, keeping its data in a folder of its own, on a company
+''' made through the start dialog's "Create a new Company.".
+''' </summary>
+Public Module App
+    Public Main As MainFrm
+    Public ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "domy-tests-" & Process.GetCurrentProcess.Id)
+
+    Public Sub Start()
+        If Main IsNot Nothing Then Return
+        Ui.Run(Sub()
+                   Main = New MainFrm
+                   SharedFunctions.SoftwarePath = Folder
+                   Ui.Expect(Of WelcomeFrm)(Sub(f) f.btnOK.PerformClick())
+                   Ui.Expect(Of OpenDialog)(Sub(f)
+                                                f.RadioButton2.Checked = True
+                                                f.Button1.PerformClick()
+                                            End Sub)
+                   Ui.Expect(Of SetupForm)(Sub(f) FillCompany(f, "Shop"))
+                   Main.Show()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the new-company dialog with a name, a fiscal year end and a 5% tax "GST", and saves.
+    ''' </summary>
+    Public Sub FillCompany(ByVal f As SetupForm, ByVal name As String)
+        f.TextBox1.Text = name
+        f.DateTimePicker1.Value = New Date(Today.Year, 12, 31)
+        f.TextBox3.Text = "GST"
+        f.TextBox19.Text = "5"
+        f.Button1.PerformClick()
+    End Sub
+End Module

@@ -4,6 +4,7 @@
 ''' </summary>
 Public Module App
     Public Main As MainFrm
+    Public StartTitle As String
     Public ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "domy-tests-" & Process.GetCurrentProcess.Id)
 
     Public Sub Start()
@@ -18,6 +19,19 @@ Public Module App
                                             End Sub)
                    Ui.Expect(Of SetupForm)(Sub(f) FillCompany(f, "Shop"))
                    Main.Show()
+                   StartTitle = Main.Text
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Closes the open company through File > New Company and opens a new one of that name, so
+    ''' that a test starts from an empty company.
+    ''' </summary>
+    Public Sub NewCompany(ByVal name As String)
+        Start()
+        Ui.Run(Sub()
+                   Ui.Expect(Of SetupForm)(Sub(f) FillCompany(f, name))
+                   Main.MenuItem8.PerformClick()
                End Sub)
     End Sub
 

@@ -513,13 +513,22 @@ Partial Public Class MainFrm
     End Sub
 
     ''' <summary>
-    ''' Another process of the same name, or Nothing.
+    ''' Another process running this program, or Nothing. Mono names a program started from a path
+    ''' with backslashes after the runtime itself (its own process by the runtime's full path), so
+    ''' the file name is compared, and where Linux shows command lines, those too.
     ''' </summary>
     Private Function GetRunningInstance(ByVal processName As String) As Process
-        For Each p As Process In Process.GetProcessesByName(processName)
-            If p.Id <> Process.GetCurrentProcess.Id Then Return p
+        Dim self As Process = Process.GetCurrentProcess
+        For Each p As Process In Process.GetProcessesByName(IO.Path.GetFileName(processName))
+            If p.Id <> self.Id AndAlso CommandLine(p) = CommandLine(self) Then Return p
         Next
         Return Nothing
+    End Function
+
+    Private Function CommandLine(ByVal p As Process) As String
+        Dim file As String = "/proc/" & p.Id & "/cmdline"
+        If IO.File.Exists(file) Then Return IO.File.ReadAllText(file)
+        Return ""
     End Function
 
     ''' <summary>

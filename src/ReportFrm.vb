@@ -238,7 +238,24 @@ Public Class ReportFrm
     ''' the two dates in order.
     ''' </summary>
     Private Sub DateTimePickers_CloseUp(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.CloseUp, DateTimePicker2.CloseUp
+        CalendarDropped = False
         Button3_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Mono never raises CloseUp. Its calendar gives the focus back to the picker when it closes,
+    ''' so the first GotFocus after a DropDown stands for CloseUp.
+    ''' </summary>
+    Private CalendarDropped As Boolean
+
+    Private Sub DateTimePickers_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.DropDown, DateTimePicker2.DropDown
+        CalendarDropped = True
+    End Sub
+
+    Private Sub DateTimePickers_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.GotFocus, DateTimePicker2.GotFocus
+        If CalendarDropped Then
+            DateTimePickers_CloseUp(sender, e)
+        End If
     End Sub
 
     ''' <summary>
@@ -1498,9 +1515,10 @@ Public Class ReportFrm
         AddLine(tempArList)
 
         ' NET INCOME copies the NET ORDINARY INCOME line, so both show the same figure. In
-        ' PrintTable only its format code differs.
-        tLine = tLine.Clone
-        tLine.Text = "NET INCOME"
+        ' PrintTable only its format code differs. A Clone of the line would lose its figure
+        ' under Mono, so the copy is built anew.
+        tLine = New ListViewItem(New String() {"NET INCOME", tLine.SubItems(1).Text})
+        tLine.Font = BoldFont
         ListView1.Items.Add(tLine)
 
         tRow = PrintTable.NewRow

@@ -90,8 +90,17 @@ Namespace CrystalDecisions.Windows.Forms
         Private report As CrystalDecisions.CrystalReports.Engine.ReportDocument
 
         Public Sub New()
+            AddHandler grid.CellFormatting, AddressOf FormatAmount
             Controls.Add(grid)
             Controls.Add(parameters)
+        End Sub
+
+        ' Amounts show with two decimals, as a printed report would.
+        Private Sub FormatAmount(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs)
+            If TypeOf e.Value Is Double OrElse TypeOf e.Value Is Decimal Then
+                e.Value = CDec(e.Value).ToString("N2")
+                e.FormattingApplied = True
+            End If
         End Sub
 
         Public Property ReportSource As Object

@@ -473,15 +473,17 @@ Public Class AccountSetupFrm
     Private Sub AccountSetupFrm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim tResult As DialogResult
         ' Choosing Yes runs the same save path as the Save button. Cancel and a failed save both
-        ' leave DialogResult at None.
+        ' leave DialogResult at None and cancel the closing, as Mono closes the dialog otherwise.
         If dataChanged Then
             tResult = MessageBox.Show("Do you want to save your changes?", Me.Text, _
                         MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
             If tResult = DialogResult.Cancel Then
                 Me.DialogResult = DialogResult.None
+                e.Cancel = True
             ElseIf tResult = DialogResult.Yes Then
                 Me.DialogResult = DialogResult.OK
                 Button1_Click(sender, e)
+                e.Cancel = (Me.DialogResult = DialogResult.None)
             End If
         End If
     End Sub

@@ -641,6 +641,19 @@ Partial Public Class MainFrm
     End Sub
 
     ''' <summary>
+    ''' Mono leaves an MDI child that is shown again at its old depth, and BringToFront does nothing
+    ''' to it before it is on screen, so once it is, it is raised here.
+    ''' </summary>
+    Private Sub MDIChild_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles IncomingMDIChild.VisibleChanged, OutgoingMDIChild.VisibleChanged, ReportMDIChild.VisibleChanged, SetupMDIChild.VisibleChanged, AssetTransferMDIChild.VisibleChanged, GeneralJournalMDIChild.VisibleChanged, NavigatorMDIChild.VisibleChanged, CRPrintMDIChild.VisibleChanged, TaskListMDIChild.VisibleChanged, SearchMDIChild.VisibleChanged
+        If sender.Visible Then BeginInvoke(New Action(Of Form)(AddressOf RaiseMDIChild), sender)
+    End Sub
+
+    Private Sub RaiseMDIChild(ByVal child As Form)
+        child.SendToBack()
+        child.BringToFront()
+    End Sub
+
+    ''' <summary>
     ''' As with the navigation list, focus is moved off the panel's button.
     ''' </summary>
     Private Sub Button5_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button5.GotFocus

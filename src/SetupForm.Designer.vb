@@ -716,7 +716,6 @@ Partial Class SetupForm
         'SetupForm
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.AutoScroll = True
         Me.CancelButton = Me.Button2
         Me.ClientSize = New System.Drawing.Size(588, 342)
         Me.Controls.Add(Me.Button6)

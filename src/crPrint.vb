@@ -17,9 +17,6 @@ Public Class crPrint
         crViewer.ReportSource = report
         Me.Text = title
         Me.Visible = True
-        ' Mono does not raise an MDI child that is shown again after being hidden; from the back,
-        ' the BringToFront that every caller does next raises it.
-        Me.SendToBack()
     End Sub
 
     ''' <summary>

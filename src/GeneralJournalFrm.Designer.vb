@@ -188,7 +188,6 @@ Partial Class GeneralJournalFrm
         'GeneralJournalFrm
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.AutoScroll = True
         Me.CancelButton = Me.Button1
         Me.ClientSize = New System.Drawing.Size(588, 363)
         Me.Controls.Add(Me.Label8)

@@ -103,7 +103,7 @@ Module SharedFunctions
         End If
         ' Accepted values lie strictly between -10,000,000,000 and 10,000,000,000, e.g.
         ' 9999999999.99 passes but 10000000000 is out of range.
-        If Val(num) >= MAX_VALUE Or Val(num) <= MAX_VALUE * (-1) Then
+        If CDbl(num) >= MAX_VALUE Or CDbl(num) <= MAX_VALUE * (-1) Then
             MessageBox.Show("The value is out of range.", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
         End If

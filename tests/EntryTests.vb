@@ -67,7 +67,7 @@ Public Module Entry
     End Sub
 
     ''' <summary>
-    ''' Answers the new-account dialog that an unknown account name opens, ticking the first tax.
+    ''' Answers the new-account dialog that an unknown account name opens; tax ticks the first tax.
     ''' </summary>
     Public Sub CreateAccount(Optional ByVal tax As Boolean = False)
         Ui.Expect(Of AccountSetupFrm)(Sub(a)
@@ -261,18 +261,23 @@ Public Class EntryTests
                    Dim f As IncomingFrm = IncomingFrm.getSingletonObject
                    Dim row As Integer = Entry.AddLine(f.ListView2, "1100", "1101 Cash")
                    Entry.Click(f.ListView2, row, 1)
-                   Ui.Expect(Of CalculatorForm)(Sub(c)
-                                                    c.TextBox1.SelectAll()
-                                                    Entry.Keys(c.TextBox1, "12.5+7.5=")
-                                                    Assert.Equal("20", c.TextBox1.Text)
-                                                    Entry.Keys(c.TextBox1, "*1000000000=")
-                                                    Assert.Equal("The result is out of range!", Ui.Messages.Last)
-                                                    Entry.Keys(c.TextBox1, "2" & vbCr)
-                                                End Sub)
+                   ' The keys go in once the dialog's loop runs, so that its warning box is answered.
+                   Dim chain As String = Nothing
+                   Ui.Expect(Of CalculatorForm)(Sub(c) c.BeginInvoke(Sub()
+                                                                         c.TextBox1.SelectAll()
+                                                                         Entry.Keys(c.TextBox1, "12.5+7.5=")
+                                                                         chain = c.TextBox1.Text
+                                                                         Entry.Keys(c.TextBox1, "*1000000000=")
+                                                                         Entry.Keys(c.TextBox1, "2" & vbCr)
+                                                                     End Sub))
                    Entry.Keys(f.ListView2.cbTextbox, "=")
+                   Assert.Equal("20", chain)
+                   Assert.Equal("The result is out of range!", Ui.Messages.Last)
                    Assert.Equal("40", f.ListView2.cbTextbox.Text)
                    f.ListView2.cbTextbox.Visible = False
                    Assert.Equal("40.00", f.ListView2.GetCell(row, 1))
+                   Ui.Reply(DialogResult.No)
+                   f.Button1.PerformClick()
                End Sub)
     End Sub
 

@@ -7,8 +7,9 @@ Imports System.Threading
 ''' <summary>
 ''' Runs the program's windows on one thread with a message loop, as the program's own Sub Main
 ''' would, and answers the modal dialogs it opens while a test runs: a dialog gets the next answer
-''' queued with Expect; a message box gets the next reply queued with Reply, or its first button,
-''' and its text is kept in Messages.
+''' queued with Expect; a message box gets the next reply queued with Reply, or else No to
+''' "Do you want to save your changes?" and its first button to any other, and its text is kept in
+''' Messages.
 ''' </summary>
 Public Module Ui
     Public ReadOnly Messages As New List(Of String)
@@ -78,11 +79,15 @@ Public Module Ui
             Messages.Add(CStr(text.GetValue(dialog)))
             If Replies.Count > 0 Then
                 dialog.DialogResult = Replies.Dequeue()
+            ElseIf Messages.Last() = "Do you want to save your changes?" Then
+                dialog.DialogResult = DialogResult.No
             Else
                 CType(dialog.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Button())(0).PerformClick()
             End If
         ElseIf Answers.Count > 0 AndAlso Answers.Peek().Key Is dialog.GetType() Then
-            Answers.Dequeue().Value.Invoke(dialog)
+            ' Posted, so that this tick ends and dialogs the answer opens are answered in turn.
+            Dim answer As Action(Of Form) = Answers.Dequeue().Value
+            dialog.BeginInvoke(New MethodInvoker(Sub() answer(dialog)))
         Else
             Unexpected.Add(dialog.GetType().Name)
             dialog.DialogResult = DialogResult.Cancel

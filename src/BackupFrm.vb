@@ -229,9 +229,9 @@ Public Class BackupFrm
                 If tmpEntry.IsDirectory And Not File.Exists(strDestFolder & tmpEntry.Name.ToString) Then
                     Directory.CreateDirectory(strDestFolder & tmpEntry.Name.ToString.TrimEnd("\"c))
                 Else
-                    ' Only backslash-separated names get their parent folder created here. An
-                    ' index of 0 or -1 means there is no folder part.
-                    Dim testint As Object = tmpEntry.Name.ToString.LastIndexOf("\")
+                    ' Names separated by backslashes or, as Mono writes them, slashes get their
+                    ' parent folder created here. An index of 0 or -1 means there is no folder part.
+                    Dim testint As Object = tmpEntry.Name.ToString.LastIndexOfAny(New Char() {"\"c, "/"c})
                     If testint > 0 Then
                         path = tmpEntry.Name.ToString.Substring(0, testint)
                         If Not Directory.Exists(strDestFolder & path & "\") Then
@@ -332,7 +332,7 @@ Public Class BackupFrm
         ' Only the first folder in temp is used, and its name becomes the company folder name. The
         ' archive must hold at least one top-level folder.
         strFolder = IO.Directory.GetDirectories(softwareDirectory & "\Data\temp\")(0).ToString
-        Dim LoadName As Object = strFolder.Substring(strFolder.LastIndexOf("\") + 1)
+        Dim LoadName As Object = strFolder.Substring(strFolder.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
 
         ' The first .eac file found directly in that folder is the one returned.
         dirStrings = System.IO.Directory.GetFiles(strFolder & "\", "*.eac")
@@ -349,7 +349,7 @@ Public Class BackupFrm
                 Call SharedFunctions.DirectoryCopy(strFolder, softwareDirectory & "\Data\" & LoadName)
                 System.IO.Directory.Delete(softwareDirectory & "\Data\temp\", True)
                 Dim EACFile As String
-                EACFile = dirStrings(0).Substring(dirStrings(0).LastIndexOf("\") + 1)
+                EACFile = dirStrings(0).Substring(dirStrings(0).LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
                 Return softwareDirectory & "\Data\" & LoadName & "\" & EACFile
             Catch ex As Exception
                 System.Windows.Forms.MessageBox.Show("This backup file is invalid!", "Restore", _

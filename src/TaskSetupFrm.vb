@@ -290,11 +290,15 @@ Public Class TaskSetupFrm
     Private Sub TaskSetupFrm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If ModifyFlag Then
             Select Case MessageBox.Show("Do you want to save your changes?", Me.Text, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+                ' Mono closes the dialog even when DialogResult is back to None, so Cancel and a
+                ' save that fails its checks keep the dialog open by cancelling the close.
                 Case DialogResult.Cancel
                     DialogResult = 0
+                    e.Cancel = True
                 ' Yes runs the same checks and save as the Save button.
                 Case DialogResult.Yes
                     Button1_Click(sender, e)
+                    e.Cancel = (DialogResult = 0)
             End Select
         End If
     End Sub

@@ -316,9 +316,9 @@ Partial Public Class MainFrm
     Sub OpenCompany(ByVal cname As String)
         Me.Cursor = Cursors.WaitCursor
         ' DatabasePath is the DB folder beside the company file, so "C:\Acct\Data\Shop\Shop.eac"
-        ' gives "C:\Acct\Data\Shop\DB\". cname must contain a backslash, or Substring gets -1 and
-        ' throws.
-        DatabasePath = cname.Substring(0, cname.LastIndexOf("\")) & "\DB\"
+        ' gives "C:\Acct\Data\Shop\DB\". cname is cut at its last backslash, or slash where Mono's
+        ' file dialog hands one.
+        DatabasePath = cname.Substring(0, cname.LastIndexOfAny("\/".ToCharArray())) & "\DB\"
         If Not System.IO.Directory.Exists(DatabasePath) Then
             'no data were found
             MessageBox.Show("Company data files not found!")

@@ -10,14 +10,16 @@ Public Class CompanyTests
         Ui.Run(Sub()
                    Dim saved = Trial.Save()
                    Try
-                       Trial.Stamp(Today.AddDays(-12), Nothing)
+                       Trial.Stamp(MyRegistry.InstallDate, Today.AddDays(-12))
+                       Trial.Stamp(MyRegistry.LastUseDate, Nothing)
                        Assert.Equal(18, MyRegistry.GetTrialDaysLeft())
-                       Trial.Stamp(Today.AddDays(-30), Nothing)
+                       Trial.Stamp(MyRegistry.InstallDate, Today.AddDays(-30))
                        Assert.Equal(0, MyRegistry.GetTrialDaysLeft())
-                       Trial.Stamp(Today.AddDays(-12), Today.AddDays(1))
+                       Trial.Stamp(MyRegistry.InstallDate, Today.AddDays(-12))
+                       Trial.Stamp(MyRegistry.LastUseDate, Today.AddDays(1))
                        Assert.Equal(0, MyRegistry.GetTrialDaysLeft())
-                       ' The clock-back check marks the trial as ended for good.
-                       Trial.Stamp(Nothing, Today)
+                       ' The clock-back check ends the trial for good, also once the clock is right.
+                       Trial.Stamp(MyRegistry.LastUseDate, Today)
                        Assert.Equal(0, MyRegistry.GetTrialDaysLeft())
                    Finally
                        Trial.Restore(saved)
@@ -31,7 +33,8 @@ Public Class CompanyTests
         Ui.Run(Sub()
                    Dim saved = Trial.Save()
                    Try
-                       Trial.Stamp(Today.AddDays(-12), Nothing)
+                       Trial.Stamp(MyRegistry.InstallDate, Today.AddDays(-12))
+                       Trial.Stamp(MyRegistry.LastUseDate, Nothing)
                        Dim welcome As String = "", stayedOpen As Boolean
                        Ui.Expect(Of WelcomeFrm)(Sub(f)
                                                     welcome = f.lblMSG.Text
@@ -63,7 +66,7 @@ Public Class CompanyTests
         App.NewCompany("Open One")
         App.NewCompany("Open Two")
         Ui.Run(Sub()
-                   Drive.ExpectFile("Open One\Open One.eac")
+                   Drive.ExpectFile(App.Folder & "/Data/Open One/Open One.eac")
                    App.Main.MenuItem9.PerformClick()
                    Assert.Equal("Open One - DoMy Accounting", App.Main.Text)
                    Assert.Equal("Open One", TAccountList.getSingletonObject().CompanyInfoDataset.Tables(0).Rows(0)("Name"))
@@ -109,7 +112,7 @@ Public Class CompanyTests
 
                    Drive.Post(Today, "1101 Cash", "1102 Bank", "20.00", "lost")
                    Ui.Messages.Clear()
-                   Drive.ExpectFile("Safe Keeping.eab")
+                   Drive.ExpectFile(App.Folder & "/Data/Backup/Safe Keeping.eab")
                    App.Main.MenuItem45.PerformClick()
                    Assert.Equal("'Safe Keeping' already exists. Do you want to replace it?", Ui.Messages(1))
                    Assert.Equal("Restore completed successfully.", Ui.Messages.Last())
@@ -132,7 +135,7 @@ Public Class CompanyTests
                    chart.Load(SharedFunctions.DatabasePath & "ChartOfAccount.dat")
                    Assert.Equal("PST", chart.GetElementsByTagName("A2202")(0).Attributes("Name").Value)
                    Dim list = TAccountList.getSingletonObject()
-                   Assert.Contains("    2202 PST", list.Headers(list.FindHeaderIndex("2200")).Items.Cast(Of String))
+                   Assert.Contains("    2202 PST", CType(list.Headers(list.FindHeaderIndex("2200")), TAccountHeader).Items.Cast(Of String))
                End Sub)
     End Sub
 
@@ -191,7 +194,7 @@ Public Class CompanyTests
                                                      f.Button1.PerformClick()
                                                  End Sub)
                    setup.ListView1.MenuItem7.PerformClick()
-                   Assert.Equal("    8101 Office Rent", setup.ListView1.SelectedItems(0).Text)
+                   Assert.Equal("8101 Office Rent", setup.ListView1.SelectedItems(0).Text.Trim)
                    Assert.Equal("Office Rent", TAccountList.getSingletonObject().GetAccountNode("A8101").GetAttribute("Name"))
                    Assert.Equal(1, (New AccessDB).GetTransactionTable("select * from Transactions where Account = '8101 Office Rent'").Rows.Count)
                End Sub)
@@ -206,14 +209,14 @@ Public Class CompanyTests
                    setup.ListView1.MenuItem8.PerformClick()
                    Dim current As Xml.XmlElement = TAccountList.getSingletonObject().GetAccountNode("A1100")
                    Assert.Equal({"1102", "1101"}, current.ChildNodes.Cast(Of Xml.XmlElement).Select(Function(a) a.GetAttribute("Number")))
-                   Assert.Equal("    1102 Bank", setup.ListView1.Items(setup.ListView1.SelectedIndices(0)).Text)
+                   Assert.Equal("1102 Bank", setup.ListView1.SelectedItems(0).Text.Trim)
 
                    Drive.Pick(setup.ListView1, "1101 Cash")
                    Ui.Messages.Clear()
                    setup.ListView1.MenuItem1.PerformClick()
                    Assert.Equal({"Are you sure you want to delete account '1101 Cash'?"}, Ui.Messages)
                    Assert.Null(TAccountList.getSingletonObject().GetAccountNode("A1101"))
-                   Assert.DoesNotContain("    1101 Cash", setup.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                   Assert.DoesNotContain("1101 Cash", setup.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text.Trim))
                End Sub)
     End Sub
 
@@ -227,7 +230,7 @@ Public Class CompanyTests
                    Dim preview = App.Main.CRPrintMDIChild
                    Assert.True(preview.Visible)
                    Assert.Equal("Chart of Accounts Print Preview", preview.Text)
-                   Dim rows = preview.crViewer.ReportSource.DataSource.Rows.Cast(Of DataRow)
+                   Dim rows = CType(preview.crViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).DataSource.Rows.Cast(Of DataRow)
                    Assert.Equal(12.34, rows.Single(Function(r) r("Account").ToString.Trim = "1101 Cash")("Balance"))
                    Assert.Equal("B", rows.Single(Function(r) r("Account").ToString.Trim = "8100 Expenses")("Format"))
                End Sub)
@@ -281,24 +284,21 @@ Friend Module Trial
     End Function
 
     Sub Restore(ByVal saved As Object())
-        Stamp(Nothing, Nothing)
+        Key().DeleteValue(MyRegistry.InstallDate, False)
+        Key().DeleteValue(MyRegistry.LastUseDate, False)
         If saved(0) IsNot Nothing Then Key().SetValue(MyRegistry.InstallDate, saved(0))
         If saved(1) IsNot Nothing Then Key().SetValue(MyRegistry.LastUseDate, saved(1))
     End Sub
 
     ''' <summary>
-    ''' Sets the install and last-use dates; Nothing removes the value.
+    ''' Sets the install (t1) or last-use (t2) date; Nothing removes it.
     ''' </summary>
-    Sub Stamp(ByVal install As Date?, ByVal lastUse As Date?)
-        Dim names() As String = {MyRegistry.InstallDate, MyRegistry.LastUseDate}
-        Dim dates() As Date? = {install, lastUse}
-        For i As Integer = 0 To 1
-            If dates(i).HasValue Then
-                Key().SetValue(names(i), New CDkeyLib.XTea().EncryptString(CUInt(MyRegistry.conKeyNumber), CUInt(dates(i).Value.ToString("yyyyMMdd")), MyRegistry.conKeyName))
-            Else
-                Key().DeleteValue(names(i), False)
-            End If
-        Next
+    Sub Stamp(ByVal name As String, ByVal day As Date?)
+        If day.HasValue Then
+            Key().SetValue(name, New CDkeyLib.XTea().EncryptString(CUInt(MyRegistry.conKeyNumber), CUInt(day.Value.ToString("yyyyMMdd")), MyRegistry.conKeyName))
+        Else
+            Key().DeleteValue(name, False)
+        End If
     End Sub
 End Module
 
@@ -307,13 +307,13 @@ End Module
 ''' </summary>
 Friend Module Drive
     ''' <summary>
-    ''' Answers the next file dialog by typing a name relative to the folder the program opens it in.
+    ''' Answers the next file dialog by typing the file's full path, as a user may.
     ''' </summary>
-    Sub ExpectFile(ByVal name As String)
+    Sub ExpectFile(ByVal path As String)
         Dim dialog As Type = GetType(CommonDialog).Assembly.GetType("System.Windows.Forms.CommonDialog+DialogForm")
         GetType(Ui).GetMethod("Expect").MakeGenericMethod(dialog).Invoke(Nothing, {New Action(Of Form)(
             Sub(f)
-                f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
+                f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
                 f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
             End Sub)})
     End Sub

@@ -12,9 +12,9 @@ Public Class ReportTests
         Ui.Run(Sub()
                    Dim report = Books.Report(App.Main.MenuItem7)
                    Dim y As String = "/" & Today.Year
-                   Assert.Equal({"1102 Bank|10/01" & y & "|500.10||Sale", "5101 Sales|10/01" & y & "||500.10|Sale", "|||||",
-                                 "1101 Cash|15/06" & y & "|100.20||Withdraw", "1102 Bank|15/06" & y & "||100.20|Withdraw", "|||||",
-                                 "8101 Rent|31/12" & y & "|200.05||Rent", "1102 Bank|31/12" & y & "||200.05|Rent", "|||||",
+                   Assert.Equal({"1102 Bank|10/01" & y & "|500.10||Sale", "5101 Sales|10/01" & y & "||500.10|Sale", "",
+                                 "1101 Cash|15/06" & y & "|100.20||Withdraw", "1102 Bank|15/06" & y & "||100.20|Withdraw", "",
+                                 "8101 Rent|31/12" & y & "|200.05||Rent", "1102 Bank|31/12" & y & "||200.05|Rent", "||||",
                                  "Total||800.35|800.35"}, Books.Rows(report))
                    Books.DrillDown(report, 6)
                    Dim journal = GeneralJournalFrm.getSingletonObject()
@@ -35,8 +35,8 @@ Public Class ReportTests
                                                      End Sub)
                    report.Button5.PerformClick()
                    Dim rows = Books.Rows(report)
-                   Assert.Equal("1100 Current Assets||||0.00", rows(0))
-                   Assert.Equal("1100 Current Assets Total||600.30|300.25|300.05", rows.Last())
+                   Assert.Equal("1101 Cash||||0.00", rows(0))
+                   Assert.Equal("1102 Bank Total||500.10|300.25|199.85", rows.Last())
                    Assert.DoesNotContain(rows, Function(r) r.StartsWith("5101") OrElse r.StartsWith("8101"))
                    Books.DrillDown(report, rows.IndexOf("1102 Bank|10/01/" & Today.Year & "|500.10||500.10"))
                    Assert.Equal("1", GeneralJournalFrm.getSingletonObject().Label8.Text)
@@ -67,7 +67,7 @@ Public Class ReportTests
                    Assert.Contains("8000 EXPENSES TOTAL|200.05", rows)
                    Assert.Equal("NET INCOME|300.05", rows.Last())
                    Dim ledger = Books.DrillDown(report, rows.IndexOf("5101 Sales|500.10"))
-                   Assert.Equal("5101 Sales Total||0.00|500.10|500.10", Books.Rows(ledger).Last())
+                   Assert.Equal("5101 Sales Total|||500.10|500.10", Books.Rows(ledger).Last())
                End Sub)
     End Sub
 

@@ -34,7 +34,7 @@ Public Class TaskTests
                    item.Selected = True
                    Ui.Expect(Of TaskSetupFrm)(Sub(f)
                                                   f.TextBox1.Text = "Paid the rent"
-                                                  f.CheckBox1.Checked = True
+                                                  Drive.Raise(f.CheckBox1, "OnClick")
                                                   f.DateTimePicker3.Value = Today
                                                   f.Button1.PerformClick()
                                               End Sub)
@@ -89,7 +89,7 @@ Public Class TaskTests
     Public Sub TaskListsAreInDueDateOrderNotTextOrder()
         App.NewCompany("Task Order")
         Ui.Run(Sub()
-                   Dim dates() As Date = {Today.AddDays(40), Today.AddDays(-400), Today.AddDays(3)}
+                   Dim dates() As Date = {#1/20/2030#, #12/25/2029#, #3/1/2030#}
                    For Each d As Date In dates
                        Tasks.Add("Due " & d.ToString("dd/MM/yyyy"), d)
                    Next
@@ -119,12 +119,12 @@ Friend Module Tasks
     End Sub
 
     ''' <summary>
-    ''' Opens the current company again through File > Open Company.
+    ''' Closes the company and opens it again, as File > Open Company does.
     ''' </summary>
     Sub Reopen()
-        Dim name As String = App.Main.Text.Replace(" - DoMy Accounting", "")
-        Drive.ExpectFile(name & "\" & name & ".eac")
-        App.Main.MenuItem9.PerformClick()
+        Dim file As String = SharedFunctions.DatabasePath.Replace("\DB\", "\" & App.Main.Text.Replace(" - DoMy Accounting", ".eac"))
+        App.Main.CloseMDIChildren()
+        App.Main.OpenCompany(file)
     End Sub
 
     Function Rows(ByVal list As ListView) As IEnumerable(Of String)

@@ -43,10 +43,11 @@ Public Module Ui
                                                               failure = ex
                                                           End Try
                                                       End Sub))
-        If Not done.AsyncWaitHandle.WaitOne(180000) Then Throw New TimeoutException("The program did not return.")
-        If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
+        Dim returned As Boolean = done.AsyncWaitHandle.WaitOne(180000)
         Dim left As String = String.Join(", ", Unexpected) & String.Join(", ", Answers.Select(Function(a) a.Key.Name))
         Unexpected.Clear() : Answers.Clear() : Replies.Clear()
+        If Not returned Then Throw New TimeoutException("The program did not return.")
+        If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
         If left <> "" Then Throw New Xunit.Sdk.XunitException("Dialogs not answered as expected: " & left)
     End Sub
 
@@ -69,6 +70,8 @@ Public Module Ui
 
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
         Dim dialog As Form = Nothing
+        ' Mono shows one file dialog form again and again.
+        Handled.RemoveAll(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms
             If f.Modal AndAlso f.Visible AndAlso Not Handled.Contains(f) Then dialog = f
         Next

@@ -348,21 +348,9 @@ Friend Module Drive
         App.Main.GeneralJournal_Click(Nothing, Nothing)
         Dim journal = GeneralJournalFrm.getSingletonObject()
         journal.IncomingDateTimePicker.Value = day
-        AddLine(journal.ListView1, debit, amount, "", memo)
-        AddLine(journal.ListView1, credit, "", amount, memo)
+        Entry.AddLine(journal.ListView1, Nothing, debit, amount, Nothing, memo)
+        Entry.AddLine(journal.ListView1, Nothing, credit, Nothing, Nothing, memo)
         journal.Button7.PerformClick()
-    End Sub
-
-    ''' <summary>
-    ''' Fills a new line as a click on the grid's "Create new..." row makes one.
-    ''' </summary>
-    Sub AddLine(ByVal grid As CustomGridView.TransactSinkGridView, ByVal ParamArray cells() As String)
-        Dim row As Integer = grid.Items.Count - 1
-        grid.InsertRow(row, False)
-        grid.AddHeaderTransaction(grid.GetActiveHeaderIndex(row), grid.Items(row))
-        For i As Integer = 0 To cells.Length - 1
-            grid.SetCell(row, i, cells(i))
-        Next
     End Sub
 
     ''' <summary>

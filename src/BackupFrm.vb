@@ -54,11 +54,11 @@ Public Class BackupFrm
                     If dia = DialogResult.Yes Then
                         Dim strTmp As String
                         strTmp = SharedFunctions.DatabasePath
-                        ' Each cut drops the last backslash-delimited segment, so two cuts go two
-                        ' levels up. For example, "C:\A\B\C\x" gives "C:\A\B". DatabasePath needs
-                        ' at least two backslashes, or Substring gets a length of -1.
-                        strTmp = strTmp.Substring(0, strTmp.LastIndexOf("\"))
-                        strTmp = strTmp.Substring(0, strTmp.LastIndexOf("\"))
+                        ' Each cut drops the last segment after a backslash, or a slash as Mono's
+                        ' file dialog hands them, so two cuts go two levels up. For example,
+                        ' "C:\A\B\C\x" gives "C:\A\B".
+                        strTmp = strTmp.Substring(0, strTmp.LastIndexOfAny("\/".ToCharArray()))
+                        strTmp = strTmp.Substring(0, strTmp.LastIndexOfAny("\/".ToCharArray()))
 
                         ' Zipping runs on the UI thread, so the main form shows a wait cursor
                         ' until zipFiles returns.
@@ -73,8 +73,8 @@ Public Class BackupFrm
                 Else
                     Dim strTmp As String
                     strTmp = SharedFunctions.DatabasePath
-                    strTmp = strTmp.Substring(0, strTmp.LastIndexOf("\"))
-                    strTmp = strTmp.Substring(0, strTmp.LastIndexOf("\"))
+                    strTmp = strTmp.Substring(0, strTmp.LastIndexOfAny("\/".ToCharArray()))
+                    strTmp = strTmp.Substring(0, strTmp.LastIndexOfAny("\/".ToCharArray()))
 
                     MainFrm.getSingletonObject.Cursor = Cursors.WaitCursor
 
@@ -152,7 +152,7 @@ Public Class BackupFrm
         ' Entry names keep inPath's last folder. For example, inPath "C:\App\Data" gives offset
         ' "C:\App", and "C:\App\Data\x.eac" is stored as "Data\x.eac". Restore relies on this top
         ' folder.
-        folderOffset = inPath.Substring(0, inPath.LastIndexOf("\"))
+        folderOffset = inPath.Substring(0, inPath.LastIndexOfAny("\/".ToCharArray()))
         Dim crc As New Crc32
         Try
             outFile = New ZipOutputStream(File.Create(zipFileName))

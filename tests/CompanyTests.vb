@@ -100,9 +100,12 @@ Public Class CompanyTests
     End Sub
 
     <Fact>
-    Public Sub BackupZipsTheCompanyAndRestoreBringsItBack()
+    Public Sub BackupZipsTheCompanyOpenedThroughTheFileDialogAndRestoreBringsItBack()
         App.NewCompany("Safe Keeping")
         Ui.Run(Sub()
+                   ' Mono's file dialog hands the path with slashes.
+                   Drive.ExpectFile(App.Folder & "/Data/Safe Keeping/Safe Keeping.eac")
+                   App.Main.MenuItem9.PerformClick()
                    Drive.Post(Today, "1101 Cash", "1102 Bank", "10.00", "kept")
                    Ui.Messages.Clear()
                    Ui.Expect(Of BackupFrm)(Sub(f) f.Button1.PerformClick())

@@ -166,9 +166,17 @@ Partial Public Class MainFrm
   ''' </summary>
   Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
     If m.Msg = WM_CLOSE Then
-      ' The flag is set before MyBase.WndProc so that handlers run during base processing of this
-      ' close (such as FormClosing or a child window's closing) can already see it.
+      ' A child that hides itself while the flag is set closes this form again, and Mono asks
+      ' every child, hidden ones too, on each close. So the children are closed first, one at a
+      ' time as File > Exit does; a close they ask for meanwhile is left to this one, and a child
+      ' that stays open cancels it.
+      If MainFrmCloseEvent Then Return
+      ' The flag is set before the children are closed so that their closing handlers see it.
       MainFrmCloseEvent = True
+      If Not CloseMDIChildren() Then
+        MainFrmCloseEvent = False
+        Return
+      End If
     Else
       MainFrmCloseEvent = False
     End If

@@ -114,10 +114,11 @@ Public Class PrintInvoiceReceiptFrm
 
     Public Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        ' Each vbNewLine is two characters and vbCr is one, so the length difference counts the
-        ' line breaks. For example, "a" & vbNewLine & "b" gives 4 - 3 = 1 break, which is two
-        ' lines. More than 9 breaks means more than 10 lines.
-        If TextBox1.Text.Length - TextBox1.Text.Replace(vbNewLine, vbCr).Length > 9 Then
+        ' Each line break ends in one vbLf, whether it is vbNewLine or, as Mono's TextBox makes it,
+        ' vbLf alone, so the length difference counts the line breaks. For example, "a" &
+        ' vbNewLine & "b" gives 4 - 3 = 1 break, which is two lines. More than 9 breaks means more
+        ' than 10 lines.
+        If TextBox1.Text.Length - TextBox1.Text.Replace(vbLf, "").Length > 9 Then
             System.Windows.Forms.MessageBox.Show("Please keep the 'To Address' in 10 lines.", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -236,10 +237,14 @@ Public Class PrintInvoiceReceiptFrm
             ' selected.
             e.Handled = True
             Dim SelectStart As Integer = sender.SelectionStart
-            Dim SearchString As String = sender.Text.Remove(SelectStart, sender.SelectionLength)
+            ' The selected text's length, as Mono's SelectionLength miscounts line breaks.
+            Dim SearchString As String = sender.Text.Remove(SelectStart, sender.SelectedText.Length)
             SearchString = SearchString.Insert(SelectStart, e.KeyChar)
             ' A key that would exceed MaxLength is dropped, because Handled is already set.
             If SearchString.Length > sender.MaxLength Then Exit Sub
+            ' The selection is cleared first, as Mono's TextBox fails when its text is set while
+            ' all of several lines is selected.
+            sender.SelectionLength = 0
             sender.text = SearchString
             If SearchString.Trim = "" Then
                 sender.SelectionStart = SelectStart + 1

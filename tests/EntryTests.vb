@@ -182,7 +182,7 @@ Public Class EntryTests
     End Sub
 
     <Fact>
-    Public Sub PrintInvoicePreviewsTheRevenueLinesAndTotal()
+    Public Sub PrintInvoicePreviewsTheRevenueLinesAndCompletesTheSavedMultiLineName()
         App.NewCompany("Invoice")
         Ui.Run(Sub()
                    App.Main.Button1_Click(Nothing, Nothing)
@@ -193,7 +193,7 @@ Public Class EntryTests
                    f.Button4.PerformClick()
                    Dim p As PrintInvoiceReceiptFrm = App.Main.MdiChildren.OfType(Of PrintInvoiceReceiptFrm).Single()
                    Assert.Equal("Invoice", p.Text)
-                   p.TextBox1.Text = "Acme Ltd"
+                   p.TextBox1.Text = "Acme Ltd" & vbLf & "1 Main St"
                    p.Button1.PerformClick()
 
                    Assert.Equal("Invoice Print Preview", App.Main.CRPrintMDIChild.Text)
@@ -203,13 +203,27 @@ Public Class EntryTests
                    Assert.Equal("Invoice", Entry.Parameter(report, "reportTitle"))
                    Assert.Equal("80.4", Entry.Parameter(report, "invoiceTotal"))
                    Assert.Equal("1", Entry.Parameter(report, "strNumber"))
-                   Assert.Equal("Acme Ltd", Entry.Parameter(report, "toAddress"))
+                   Assert.Equal("Acme Ltd" & vbLf & "1 Main St", Entry.Parameter(report, "toAddress"))
                    Assert.Contains("Acme Ltd", IO.File.ReadAllText(SharedFunctions.DatabasePath & "CompanyData.dat"))
+
+                   ' The saved name is completed with its rest selected, and the next key replaces the rest.
+                   p.TextBox1.Text = ""
+                   Entry.Keys(p.TextBox1, "A")
+                   Assert.Equal("Acme Ltd" & vbLf & "1 Main St", p.TextBox1.Text)
+                   Entry.Keys(p.TextBox1, "x")
+                   Assert.Equal("Ax", p.TextBox1.Text)
+                   ' So does a key over the whole of a long address, as Mono's Ctrl+A selects it.
+                   p.TextBox1.Text = String.Join(vbLf, Enumerable.Repeat("line", 11))
+                   p.TextBox1.Focus()
+                   p.TextBox1.SelectAll()
+                   Application.DoEvents()
+                   Entry.Keys(p.TextBox1, "Q")
+                   Assert.Equal("Q", p.TextBox1.Text)
                End Sub)
     End Sub
 
     <Fact>
-    Public Sub PrintReceiptPreviewsTheExpenseLinesAsAReceipt()
+    Public Sub PrintReceiptRefusesAToAddressOfElevenLinesAndPreviewsTheExpenseLines()
         App.NewCompany("Receipt")
         Ui.Run(Sub()
                    App.Main.Button2_Click(Nothing, Nothing)
@@ -220,6 +234,10 @@ Public Class EntryTests
                    f.Button4.PerformClick()
                    Dim p As PrintInvoiceReceiptFrm = App.Main.MdiChildren.OfType(Of PrintInvoiceReceiptFrm).Single()
                    Assert.Equal("Receipt #:", p.Label2.Text)
+                   p.TextBox1.Text = String.Join(vbLf, Enumerable.Repeat("line", 11))
+                   p.Button1.PerformClick()
+                   Assert.Equal("Please keep the 'To Address' in 10 lines.", Ui.Messages.Last)
+                   p.TextBox1.Text = String.Join(vbLf, Enumerable.Repeat("line", 10))
                    p.Button1.PerformClick()
 
                    Assert.Equal("Receipt Print Preview", App.Main.CRPrintMDIChild.Text)

@@ -515,12 +515,15 @@ Partial Public Class MainFrm
     ''' <summary>
     ''' Another process running this program, or Nothing. Mono names a program started from a path
     ''' with backslashes after the runtime itself (its own process by the runtime's full path), so
-    ''' the file name is compared, and where Linux shows command lines, those too.
+    ''' the file name is compared, and where Linux shows command lines, their part up to the
+    ''' program file, whatever arguments follow it.
     ''' </summary>
     Private Function GetRunningInstance(ByVal processName As String) As Process
         Dim self As Process = Process.GetCurrentProcess
+        Dim parts As String() = CommandLine(self).Split(ChrW(0))
+        Dim program As String = String.Join(ChrW(0), parts, 0, Math.Max(0, parts.Length - Environment.GetCommandLineArgs.Length)) & ChrW(0)
         For Each p As Process In Process.GetProcessesByName(IO.Path.GetFileName(processName))
-            If p.Id <> self.Id AndAlso CommandLine(p) = CommandLine(self) Then Return p
+            If p.Id <> self.Id AndAlso (CommandLine(p) & ChrW(0)).StartsWith(program, StringComparison.Ordinal) Then Return p
         Next
         Return Nothing
     End Function

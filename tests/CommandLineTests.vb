@@ -20,17 +20,42 @@ Public Class CommandLineTests
         Assert.Equal(home & "\Data\Cmd Line\Cmd Line.eac", LastCompanyOfStart(home, App.Folder & "/Data/Backup/Cmd Line.eab"))
     End Sub
 
-    Private Function LastCompanyOfStart(ByVal home As String, ByVal file As String) As String
+    <Fact>
+    Public Sub ASecondCopyOfTheProgramExitsWhateverItsArguments()
+        App.NewCompany("Second Copy")
+        Dim home As String = App.Folder & "/copy"
+        Dim first As Process = StartCopy(home, ""), second As Process = Nothing
+        Try
+            Process.Start("xdotool", "search --sync --onlyvisible --name ^Welcome$").WaitForExit(60000)
+            second = StartCopy(home, """" & App.Folder & "\Data\Second Copy\Second Copy.eac""")
+            Assert.True(second.WaitForExit(30000))
+            Assert.Equal(1, second.ExitCode)
+            Assert.False(first.HasExited)
+        Finally
+            For Each copy As Process In {first, second}
+                If copy IsNot Nothing AndAlso Not copy.HasExited Then copy.Kill()
+            Next
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Starts a copy of the program in home's bin folder, with an empty loc.eal, on the arguments.
+    ''' </summary>
+    Private Function StartCopy(ByVal home As String, ByVal arguments As String) As Process
         Dim bin As String = IO.Path.GetDirectoryName(New Uri(GetType(MainFrm).Assembly.CodeBase).LocalPath)
         IO.Directory.CreateDirectory(home & "/bin")
         For Each f As String In IO.Directory.GetFiles(bin)
             IO.File.Copy(f, home & "/bin/" & IO.Path.GetFileName(f), True)
         Next
-        Dim loc As String = home & "/loc.eal"
-        IO.File.WriteAllText(loc, "<NewDataSet><Table1><Path></Path></Table1></NewDataSet>")
-        Dim start As New ProcessStartInfo("mono", """" & home & "\bin\BelnoNor.exe"" """ & file & """") With {.UseShellExecute = False}
+        IO.File.WriteAllText(home & "/loc.eal", "<NewDataSet><Table1><Path></Path></Table1></NewDataSet>")
+        Dim start As New ProcessStartInfo("mono", """" & home & "\bin\BelnoNor.exe"" " & arguments) With {.UseShellExecute = False}
         start.EnvironmentVariables("MONO_PATH") = home & "/bin"
-        Using program As Process = Process.Start(start)
+        Return Process.Start(start)
+    End Function
+
+    Private Function LastCompanyOfStart(ByVal home As String, ByVal file As String) As String
+        Dim loc As String = home & "/loc.eal"
+        Using program As Process = StartCopy(home, """" & file & """")
             Try
                 Process.Start("xdotool", "search --sync --onlyvisible --name ^Welcome$").WaitForExit(60000)
                 Process.Start("xdotool", "key Tab Return").WaitForExit(10000)

@@ -1876,4 +1876,13 @@ Public Class ReportFrm
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' A save elsewhere sets NeedRefresh, and the report reloads, as Refresh does, once it is the
+    ''' active window again. Mono raises no Activated for a child that was only brought to the
+    ''' front before, but gives it the focus.
+    ''' </summary>
+    Private Sub ReportFrm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.GotFocus
+        If NeedRefresh Then Button3_Click(sender, e)
+    End Sub
+
 End Class

@@ -1641,6 +1641,15 @@ Public Class SetupForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' A save elsewhere sets NeedRefresh, and the company's setup window reloads once it is the
+    ''' active window again (or, under Mono, gets the focus); the new-company dialog has nothing to
+    ''' reload.
+    ''' </summary>
+    Private Sub SetupForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.GotFocus
+        If NeedRefresh AndAlso IsMdiChild Then RefreshListView()
+    End Sub
+
     Private Sub SetupForm_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
         ' A window hidden while minimised is set back to Normal at its last location, so it
         ' reappears usable.

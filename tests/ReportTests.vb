@@ -57,6 +57,20 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub AnOpenReportAndTheChartReloadWhenActivatedAfterASave()
+        Books.Open("Refresh Books")
+        Ui.Run(Sub()
+                   Dim report = Books.Report(App.Main.MenuItem32)
+                   Dim chart = Drive.OpenChart()
+                   Drive.Post(New Date(Today.Year, 3, 1), "1101 Cash", "5101 Sales", "20.10", "More")
+                   Drive.Raise(report, "OnActivated")
+                   Assert.Equal("Total|820.45|820.45", Books.Rows(report).Last())
+                   Drive.Raise(chart, "OnActivated")
+                   Assert.Equal("120.30", chart.ListView1.Items.Cast(Of ListViewItem).First(Function(i) i.Text.Trim = "1101 Cash").SubItems(1).Text)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub IncomeStatementGivesNetIncomeAndOpensAnAccountsLedger()
         Books.Open("Income Books")
         Ui.Run(Sub()

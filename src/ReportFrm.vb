@@ -1189,7 +1189,7 @@ Public Class ReportFrm
         'Add the Control account total balance
         If Not node.ParentNode.ParentNode.ParentNode Is AccountList.Doc Then
 
-            If ShowInactiveAccount = False And ListView1.Items.Item(ListView1.Items.Count - 1).Text = Space(4 * noCBA) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText And (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count < 5 Or (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count = 5 AndAlso ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Item(4).Text = "")) Then
+            If ShowInactiveAccount = False And ListView1.Items.Item(ListView1.Items.Count - 1).Text = Space(4 * noCBA) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText And (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count < 5 Or (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count = 5 AndAlso Val(ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Item(4).Text) = 0)) Then
                 ListView1.Items.Item(ListView1.Items.Count - 1).Remove()
                 PrintTable.Rows.RemoveAt(PrintTable.Rows.Count - 1)
             Else

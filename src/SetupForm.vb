@@ -1622,7 +1622,9 @@ Public Class SetupForm
             End If
         Next
         CustomRPT = New chartofaccounts
-        SharedFunctions.AddCRParameter(CustomRPT, "date2", DateTimePicker1.Value.ToString)
+        ' The company's fiscal year end, as the Company Info page's picker holds it only once that
+        ' page has been shown.
+        SharedFunctions.AddCRParameter(CustomRPT, "date2", CType(AccountList.CompanyInfoDataset.Tables(0).Rows(0)("FisicalYearEnd"), Date).ToString)
         SharedFunctions.AddCRParameter(CustomRPT, "strCompany", CType(AccountList.CompanyInfoDataset.Tables(0).Rows(0)("Name"), String))
         crPrint.ShowCRByDataSet(dataTable, "Chart of Accounts Print Preview", CustomRPT)
 

@@ -224,7 +224,7 @@ Public Class CompanyTests
     End Sub
 
     <Fact>
-    Public Sub ChartPrintPreviewListsEveryAccountWithItsBalance()
+    Public Sub ChartPrintPreviewListsEveryAccountWithItsBalanceToTheFiscalYearEnd()
         App.NewCompany("Chart Print")
         Ui.Run(Sub()
                    Drive.Post(Today, "1101 Cash", "1102 Bank", "12.34", "")
@@ -236,6 +236,7 @@ Public Class CompanyTests
                    Dim rows = CType(preview.crViewer.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).DataSource.Rows.Cast(Of DataRow)
                    Assert.Equal(12.34, rows.Single(Function(r) r("Account").ToString.Trim = "1101 Cash")("Balance"))
                    Assert.Equal("B", rows.Single(Function(r) r("Account").ToString.Trim = "8100 Expenses")("Format"))
+                   Assert.Equal(New Date(Today.Year, 12, 31).ToString, Entry.Parameter(preview.crViewer.ReportSource, "date2"))
                End Sub)
     End Sub
 

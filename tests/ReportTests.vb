@@ -44,6 +44,23 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub GeneralLedgerShowsAnAccountWithNoLinesAndNoBalanceOnlyWithInactiveAccounts()
+        Books.Open("Inactive Books")
+        Ui.Run(Sub()
+                   Dim report = Books.Report(App.Main.MenuItem21)
+                   For Each show As Boolean In {False, True}
+                       Ui.Expect(Of AccountSelectionFrm)(Sub(f)
+                                                             f.CheckBox1.Checked = show
+                                                             f.Button1.PerformClick()
+                                                         End Sub)
+                       report.Button5.PerformClick()
+                       Assert.Equal(show, Books.Rows(report).Any(Function(r) r.StartsWith("2201 GST")))
+                       Assert.Contains(Books.Rows(report), Function(r) r.StartsWith("1102 Bank Total"))
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TrialBalanceSumsEachAccountAndOpensItsLedger()
         Books.Open("Trial Books")
         Ui.Run(Sub()

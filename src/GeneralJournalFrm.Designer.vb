@@ -97,7 +97,7 @@ Partial Class GeneralJournalFrm
         Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label1.Location = New System.Drawing.Point(416, 319)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(56, 12)
+        Me.Label1.Size = New System.Drawing.Size(56, 14)
         Me.Label1.TabIndex = 8
         Me.Label1.Text = "Balance: "
         '

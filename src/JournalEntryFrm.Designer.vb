@@ -83,7 +83,7 @@ Partial Class JournalEntryFrm
         Me.Label4.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Label4.Location = New System.Drawing.Point(52, 264)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(100, 14)
+        Me.Label4.Size = New System.Drawing.Size(100, 16)
         Me.Label4.TabIndex = 9
         Me.Label4.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
@@ -91,7 +91,7 @@ Partial Class JournalEntryFrm
         '
         Me.Label3.Location = New System.Drawing.Point(12, 264)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(40, 12)
+        Me.Label3.Size = New System.Drawing.Size(40, 14)
         Me.Label3.TabIndex = 8
         Me.Label3.Text = "Total:"
         '
@@ -121,7 +121,7 @@ Partial Class JournalEntryFrm
         Me.Label5.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Label5.Location = New System.Drawing.Point(52, 336)
         Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(100, 14)
+        Me.Label5.Size = New System.Drawing.Size(100, 16)
         Me.Label5.TabIndex = 12
         Me.Label5.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
@@ -130,7 +130,7 @@ Partial Class JournalEntryFrm
         Me.Label6.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left, System.Windows.Forms.AnchorStyles)
         Me.Label6.Location = New System.Drawing.Point(12, 336)
         Me.Label6.Name = "Label6"
-        Me.Label6.Size = New System.Drawing.Size(40, 12)
+        Me.Label6.Size = New System.Drawing.Size(40, 14)
         Me.Label6.TabIndex = 11
         Me.Label6.Text = "Total:"
         '
@@ -161,7 +161,7 @@ Partial Class JournalEntryFrm
         Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label1.Location = New System.Drawing.Point(416, 352)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(56, 12)
+        Me.Label1.Size = New System.Drawing.Size(56, 14)
         Me.Label1.TabIndex = 13
         Me.Label1.Text = "Balance: "
         '

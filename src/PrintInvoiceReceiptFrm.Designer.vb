@@ -83,7 +83,7 @@ Partial Public Class PrintInvoiceReceiptFrm
         Me.Label8.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Label8.Location = New System.Drawing.Point(56, 232)
         Me.Label8.Name = "Label8"
-        Me.Label8.Size = New System.Drawing.Size(100, 14)
+        Me.Label8.Size = New System.Drawing.Size(100, 16)
         Me.Label8.TabIndex = 9
         Me.Label8.Text = "0.00"
         Me.Label8.TextAlign = System.Drawing.ContentAlignment.MiddleRight

@@ -48,8 +48,13 @@ Public Class PrintInvoiceReceiptFrm
         ' Starts at 1, so Headers(0) adds no rows.
         For loopCol = 1 To ParentListView.Headers.Count - 1
             For loopRow = 0 To ParentListView.Headers(loopCol).Transactions.count - 1
-                ' Rows are cloned so changes in this dialog leave the parent list's items alone.
-                newItem = ParentListView.Headers(loopCol).Transactions(loopRow).clone
+                ' Rows are copied so changes in this dialog leave the parent list's items alone. A
+                ' new item, not Clone, as Mono's clone leaves its cells with the parent's row, where
+                ' they would be drawn.
+                With CType(ParentListView.Headers(loopCol).Transactions(loopRow), ListViewItem)
+                    newItem = New ListViewItem(.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text).ToArray(), -1, .ForeColor, .BackColor, .Font)
+                    newItem.Tag = .Tag
+                End With
                 newItem.Text = Trim(newItem.Text)
                 ListView1.Items.Add(newItem)
                 newItem.Checked = True

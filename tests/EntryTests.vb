@@ -193,6 +193,8 @@ Public Class EntryTests
                    f.Button4.PerformClick()
                    Dim p As PrintInvoiceReceiptFrm = App.Main.MdiChildren.OfType(Of PrintInvoiceReceiptFrm).Single()
                    Assert.Equal("Invoice", p.Text)
+                   ' The line's amount is drawn on its own row.
+                   Assert.Equal(p.ListView1.Items(0).Bounds.Y, p.ListView1.Items(0).SubItems(1).Bounds.Y)
                    p.TextBox1.Text = "Acme Ltd" & vbLf & "1 Main St"
                    p.Button1.PerformClick()
 

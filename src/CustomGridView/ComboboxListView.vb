@@ -316,6 +316,11 @@ Public Class ComboboxListView
 
 
         End If
+        ' Mono keeps a list's own rows above the controls added to it, BringToFront included, so
+        ' the editor would stay beneath them; adding a control again restacks them all, the editor
+        ' shown first. No grid uses the check box editor.
+        Controls.Remove(cbCheckBox)
+        Controls.Add(cbCheckBox)
 
     End Sub
 

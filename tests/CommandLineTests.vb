@@ -67,7 +67,9 @@ Public Class CommandLineTests
                 Next
                 Return ""
             Finally
+                ' The next copy would otherwise find this one still running.
                 program.Kill()
+                program.WaitForExit()
             End Try
         End Using
     End Function

@@ -250,6 +250,8 @@ Public Class AccountSetupFrm
         End If
 
         If Asc(e.KeyChar) = 24 Or Asc(e.KeyChar) = 3 Or Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Then
+            ' Cut, undo and paste change the text; copy does not.
+            If Asc(e.KeyChar) <> 3 Then dataChanged = True
             Exit Sub
         End If
 
@@ -386,6 +388,7 @@ Public Class AccountSetupFrm
                     Combobox1.Text = Trim(tNewAcctSetupFrm.NewAccount.Number) & " " & Trim(tNewAcctSetupFrm.NewAccount.Name)
                     If ModifyFlag = False Then Me.SetAccountNumber()
                 End If
+                tNewAcctSetupFrm.Dispose()
             End If
             Me.DialogResult = DialogResult.None
             Exit Sub

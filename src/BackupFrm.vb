@@ -162,9 +162,9 @@ Public Class BackupFrm
             For Each filePath In FilesList
                 If IO.File.Exists(filePath) = True Then
                     Dim finalLength As Integer
-                    Dim st As IO.FileStream = IO.File.OpenRead(filePath)
+                    Using st As IO.FileStream = IO.File.OpenRead(filePath)
                     ' Each file is read whole into one buffer. A length beyond Integer.MaxValue
-                    ' overflows here, and the Catch below reports it.
+                    ' overflows here, and the Catch below reports it once the file is closed.
                     finalLength = CType(st.Length, Integer)
                     ' Empty files still get an entry, with size 0 and the CRC of no data.
                     If finalLength = 0 Then
@@ -190,6 +190,7 @@ Public Class BackupFrm
                         outFile.PutNextEntry(checkEntry)
                         outFile.Write(buffer, 0, buffer.Length)
                     End If
+                    End Using
                 End If
             Next
         Catch ex As Exception
@@ -205,6 +206,7 @@ Public Class BackupFrm
         outFile.Close()
         System.Windows.Forms.MessageBox.Show("Backup completed successfully.", _
                 "Backup", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Return True
     End Function
 
     ''' <summary>
@@ -264,6 +266,7 @@ Public Class BackupFrm
             If Not myStreamRead Is Nothing Then
                 myStreamRead.Close()
             End If
+            If Not tmpStream Is Nothing Then tmpStream.Close()
             Return False
         End Try
         myStreamRead.Close()
@@ -329,9 +332,15 @@ Public Class BackupFrm
         Dim dirStrings() As String
         Dim strFolder As String
 
-        ' Only the first folder in temp is used, and its name becomes the company folder name. The
-        ' archive must hold at least one top-level folder.
-        strFolder = IO.Directory.GetDirectories(softwareDirectory & "\Data\temp\")(0).ToString
+        ' Only the first folder in temp is used, and its name becomes the company folder name. An
+        ' archive with no top-level folder is invalid.
+        dirStrings = IO.Directory.GetDirectories(softwareDirectory & "\Data\temp\")
+        If dirStrings.Length = 0 Then
+            System.Windows.Forms.MessageBox.Show("This backup file is invalid!", "Restore", _
+                MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return 2
+        End If
+        strFolder = dirStrings(0).ToString
         Dim LoadName As Object = strFolder.Substring(strFolder.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
 
         ' The first .eac file found directly in that folder is the one returned.

@@ -62,7 +62,7 @@ Module MS_JET
                             Return "Windows 95"
 
                         Case 10
-                            Select Case .Version.Revision
+                            Select Case .Version.Revision.ToString
                                 Case "2222A"
                                     Return "Windows 98"
 

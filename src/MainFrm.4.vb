@@ -64,7 +64,7 @@ Partial Public Class MainFrm
         path = path.Substring(0, path.LastIndexOfAny("\/".ToCharArray()))
         SharedFunctions.SoftwarePath = path
         If SharedFunctions.SoftwarePath.EndsWith("\bin") = True Then
-            SharedFunctions.SoftwarePath = SharedFunctions.SoftwarePath.Replace("\bin", "")
+            SharedFunctions.SoftwarePath = SharedFunctions.SoftwarePath.Substring(0, SharedFunctions.SoftwarePath.Length - 4)
         End If
         Me.SuspendLayout()
         ListView2.FullRowSelect = True
@@ -125,7 +125,10 @@ Partial Public Class MainFrm
                 ShowOpenDialog()
             Else
                 OpenCompany(filename)
-                MessageBox.Show("Restore completed successfully.", "Restore", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                ' Only when the restored company opened: OpenCompany sets its DB folder and list.
+                If TAccountList.getObjects().Count > 0 AndAlso DatabasePath = filename.Substring(0, filename.LastIndexOf("\")) & "\DB\" Then
+                    MessageBox.Show("Restore completed successfully.", "Restore", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                End If
             End If
         Else
             ShowOpenDialog()
@@ -322,9 +325,7 @@ Partial Public Class MainFrm
         If SetupMDIChild.WindowState = FormWindowState.Minimized Then
             SetupMDIChild.WindowState = FormWindowState.Normal
         End If
-        ' ActiveMdiChild is read before BringToFront, so this shows the title of whichever child
-        ' is active at that moment. It throws if no child is active.
-        StatusBar1.Panels(0).Text = ActiveMdiChild.Text
+        StatusBar1.Panels(0).Text = SetupMDIChild.Text
         SetupMDIChild.BringToFront()
     End Sub
 
@@ -343,7 +344,7 @@ Partial Public Class MainFrm
         If SetupMDIChild.WindowState = FormWindowState.Minimized Then
             SetupMDIChild.WindowState = FormWindowState.Normal
         End If
-        StatusBar1.Panels(0).Text = ActiveMdiChild.Text
+        StatusBar1.Panels(0).Text = SetupMDIChild.Text
         SetupMDIChild.BringToFront()
         Cursor = Cursors.Default
     End Sub
@@ -494,10 +495,9 @@ Partial Public Class MainFrm
                 sender.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
                 sender.left = 0 : sender.top = 0
             Else
-                ' The child is refitted only when its saved size is larger than the area in both
-                ' height and width. If it is larger in just one of them, the saved size and
-                ' location are restored unchanged.
-                If sender.lastsize.height > ClientSize.Height - StatusBar1.Height - i - 8 And sender.lastsize.width > Me.Width - x - 18 Then
+                ' The child is refitted when its saved size is larger than the area in height or
+                ' width. Otherwise the saved size and location are restored unchanged.
+                If sender.lastsize.height > ClientSize.Height - StatusBar1.Height - i - 8 Or sender.lastsize.width > Me.Width - x - 18 Then
                     sender.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
                     sender.left = 0 : sender.top = 0
                 Else

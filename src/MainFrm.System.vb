@@ -322,6 +322,7 @@ Partial Public Class MainFrm
         If Not System.IO.Directory.Exists(DatabasePath) Then
             'no data were found
             MessageBox.Show("Company data files not found!")
+            Me.Cursor = Cursors.Default
             ShowOpenDialog()
             Return
         End If
@@ -339,6 +340,7 @@ Partial Public Class MainFrm
             Me.Text = dsHeader.Tables(0).Rows(0)("CompanyName") & " - DoMy Accounting"
         Catch se As Exception
             MessageBox.Show("'" + cname + "' is not a valid DoMy Accounting file!")
+            Me.Cursor = Cursors.Default
             ShowOpenDialog()
             Return
         End Try
@@ -518,7 +520,10 @@ Partial Public Class MainFrm
                     Else
                         Me.ListView1.Items.Clear()
                         OpenCompany(dbTempPath)
-                        MessageBox.Show("Restore completed successfully.", "Restore", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        ' Only when the restored company opened: OpenCompany sets its DB folder and list.
+                        If TAccountList.getObjects().Count > 0 AndAlso DatabasePath = dbTempPath.Substring(0, dbTempPath.LastIndexOf("\")) & "\DB\" Then
+                            MessageBox.Show("Restore completed successfully.", "Restore", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        End If
                     End If
 
 

@@ -307,6 +307,7 @@ Public Class ReportFrm
             Threading.Thread.Sleep(100)
             Button3_Click(sender, e)
         End If
+        FormSelection.Dispose()
 
     End Sub
 

@@ -100,9 +100,10 @@ Public Class TaskSetupFrm
         End If
         ' Normalise the entered sequence to four digits before building the number.
         TextBox3.Text = (10000 + Val(TextBox3.Text)).ToString.Substring(1)
-        ' The saved number is always today's year plus the padded sequence, e.g. 2024 and 0012
-        ' give 20240012.
+        ' A new task's number is today's year plus the padded sequence, e.g. 2024 and 0012 give
+        ' 20240012. An edited task keeps its own year, as its label shows.
         num = (Date.Today.Year.ToString & TextBox3.Text)
+        If Not IsNothing(row) Then num = row("Number").ToString.Substring(0, 4) & TextBox3.Text
         foundRow = dtable.Select("Number = " & num)
         Dim lObj, vObj As ListViewItem, y As String, x As Integer, z As String
         ' No row means a new task, because ModifyTask never found one.
@@ -361,9 +362,10 @@ Public Class TaskSetupFrm
     End Sub
 
     ''' <summary>
-    ''' The pickers count as edited when their calendar closes, since KeyPress covers typing only.
+    ''' The pickers count as edited when their calendar closes, and Complete when it is clicked,
+    ''' since KeyPress covers typing only.
     ''' </summary>
-    Private Sub ComboBoxes_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectionChangeCommitted, DateTimePicker1.CloseUp, DateTimePicker2.CloseUp, DateTimePicker3.CloseUp
+    Private Sub ComboBoxes_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectionChangeCommitted, DateTimePicker1.CloseUp, DateTimePicker2.CloseUp, DateTimePicker3.CloseUp, CheckBox1.Click
         ModifyFlag = True
     End Sub
 

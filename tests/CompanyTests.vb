@@ -122,6 +122,18 @@ Public Class CompanyTests
                    Assert.Equal("Safe Keeping - DoMy Accounting", App.Main.Text)
                    Dim memos = (New AccessDB).GetTransactionTable("select TMemo from Transactions").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString())
                    Assert.Equal({"kept", "kept"}, memos)
+
+                   ' An archive with no company folder is refused; the start dialog that follows is closed.
+                   Dim flat As String = App.Folder & "/Data/Backup/Flat.eab"
+                   Using zip As New ICSharpCode.SharpZipLib.Zip.ZipOutputStream(IO.File.Create(flat))
+                       zip.PutNextEntry(New ICSharpCode.SharpZipLib.Zip.ZipEntry("Flat.eac"))
+                   End Using
+                   Ui.Messages.Clear()
+                   Drive.ExpectFile(flat)
+                   Ui.Expect(Of OpenDialog)(Sub(f) f.Close())
+                   App.Main.MenuItem45.PerformClick()
+                   Assert.Equal("This backup file is invalid!", Ui.Messages.Last())
+                   Assert.Equal(Cursors.Default, App.Main.Cursor)
                End Sub)
     End Sub
 

@@ -48,6 +48,29 @@ Public Class TaskTests
     End Sub
 
     <Fact>
+    Public Sub ATaskOfAnEarlierYearKeepsItsNumberAndTickingCompleteAloneAsksToSave()
+        App.NewCompany("Task Year")
+        Ui.Run(Sub()
+                   Tasks.Add("Renew the lease", Today.AddDays(5))
+                   Dim number As String = (Today.Year - 1) & "0001"
+                   TAccountList.getSingletonObject().TasksDataset.Tables("TaskTable").Rows(0)("Number") = number
+                   TAccountList.getSingletonObject().SaveTasks()
+                   Tasks.Reopen()
+                   App.Main.ListView1.Items(0).Selected = True
+                   Ui.Messages.Clear()
+                   Ui.Reply(DialogResult.Yes)
+                   Ui.Expect(Of TaskSetupFrm)(Sub(f)
+                                                  Drive.Raise(f.CheckBox1, "OnClick")
+                                                  f.Close()
+                                              End Sub)
+                   App.Main.ListView1_DoubleClick(Nothing, Nothing)
+                   Assert.Equal({"Do you want to save your changes?"}, Ui.Messages)
+                   Assert.Equal(number, App.Main.ListView1.Items(0).Tag)
+                   Assert.Equal(Today.ToString("yyyy/MM/dd"), Tasks.Saved(number)("DateCompleted"))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DeletingATaskRemovesItFromBothListsAndTheFile()
         App.NewCompany("Task Delete")
         Ui.Run(Sub()

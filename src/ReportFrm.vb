@@ -722,8 +722,8 @@ Public Class ReportFrm
         tempString = "select Account, TDate, TTime, iif(isnull(Debit),0,Debit) as Debit," & _
         " iif(isnull(Credit),0,Credit) as Credit, TransNo," & _
         " EntryWindow, PagePosition, RecordNo, TMemo from Transactions" & _
-        " where TDate >= #" & Format(DateTimePicker1.Value, "yyyy/MM/dd") & "# and" & _
-        " TDate <= #" & Format(DateTimePicker2.Value, "yyyy/MM/dd") & _
+        " where TDate >= #" & Format(DateTimePicker1.Value, "yyyy\/MM\/dd") & "# and" & _
+        " TDate <= #" & Format(DateTimePicker2.Value, "yyyy\/MM\/dd") & _
         "# order by TDate, TTime, TransNo, EntryWindow, left(PagePosition,1), val(mid(PagePosition,2,len(PagePosition)))"
 
         GnJnlTable = transDB.GetTransactionTable(tempString)
@@ -813,8 +813,8 @@ Public Class ReportFrm
 
         tempString = "select Account, sum(Debit) as Debit, sum(Credit) as Credit" & _
         " from Transactions" & _
-        " where TDate >= #" & Format(DateTimePicker1.Value, "yyyy/MM/dd") & "# and" & _
-        " TDate <= #" & Format(DateTimePicker2.Value, "yyyy/MM/dd") & _
+        " where TDate >= #" & Format(DateTimePicker1.Value, "yyyy\/MM\/dd") & "# and" & _
+        " TDate <= #" & Format(DateTimePicker2.Value, "yyyy\/MM\/dd") & _
         "#" & AccQueryString & " Group by Account"
         tbTable = transDB.GetTransactionTable(tempString)
         PrintTable = tbTable
@@ -908,8 +908,8 @@ Public Class ReportFrm
         tempString = "select Account, Left(Account,4) as AccNo, TDate, TransNo, iif(isnull(Debit),0,Debit) as Debit," & _
         " iif(isnull(Credit),0,Credit) as Credit, EntryWindow," & _
         " iif(isnull(debit),0,debit) -iif(isnull(credit),0,credit) as Balance, 0.01 as AccumulatedBalance from Transactions" & _
-        " where TDate >= #" & Format(DateTimePicker1.Value, "yyyy/MM/dd") & "# and" & _
-        " TDate <= #" & Format(DateTimePicker2.Value, "yyyy/MM/dd") & _
+        " where TDate >= #" & Format(DateTimePicker1.Value, "yyyy\/MM\/dd") & "# and" & _
+        " TDate <= #" & Format(DateTimePicker2.Value, "yyyy\/MM\/dd") & _
         "#" & AccQueryString & BTempString
 
         GLTable = transDB.GetTransactionTable(tempString)
@@ -930,7 +930,7 @@ Public Class ReportFrm
         ' figure.
         BTempString = "select Account, sum(Debit) as Debit, sum(Credit) as Credit" & _
         " from Transactions" & _
-        " where TDate < #" & Format(DateTimePicker1.Value, "yyyy/MM/dd") & "#group by Account"
+        " where TDate < #" & Format(DateTimePicker1.Value, "yyyy\/MM\/dd") & "#group by Account"
 
         tempDB = New AccessDB
         tempTable = tempDB.GetTransactionTable(BTempString)
@@ -1373,8 +1373,8 @@ Public Class ReportFrm
         tempArList.Add(1)
         tempString = "select Account, sum(Debit) as Debit, sum(Credit) as Credit" & _
         " from Transactions" & _
-        " where TDate >= #" & Format(DateTimePicker1.Value, "yyyy/MM/dd") & "# and" & _
-        " TDate <= #" & Format(DateTimePicker2.Value, "yyyy/MM/dd") & _
+        " where TDate >= #" & Format(DateTimePicker1.Value, "yyyy\/MM\/dd") & "# and" & _
+        " TDate <= #" & Format(DateTimePicker2.Value, "yyyy\/MM\/dd") & _
         "#group by Account"
 
         tbTable = transDB.GetTransactionTable(tempString)
@@ -1546,7 +1546,7 @@ Public Class ReportFrm
 
         tempString = "select Left(Account, 1) as Account, iif(isnull(sum(Debit)),0,sum(Debit)) as Debit, iif(isnull(sum(Credit)),0,sum(Credit)) as Credit" & _
         " from Transactions" & _
-        " where TDate <= #" & Format(DateTimePicker1.Value, "yyyy/MM/dd") & "# and" & _
+        " where TDate <= #" & Format(DateTimePicker1.Value, "yyyy\/MM\/dd") & "# and" & _
         " (Account LIKE '5%' or Account LIKE '6%' or Account LIKE '8%')" & _
         " group by Left(Account, 1)"
 
@@ -1589,7 +1589,7 @@ Public Class ReportFrm
 
         tempString = "select Account, sum(Debit) as Debit, sum(Credit) as Credit" & _
         " from Transactions" & _
-        " where TDate <= #" & Format(DateTimePicker1.Value, "yyyy/MM/dd") & _
+        " where TDate <= #" & Format(DateTimePicker1.Value, "yyyy\/MM\/dd") & _
         "#group by Account"
         TempTable = transDB.GetTransactionTable(tempString)
         PrintTable = New DataTable

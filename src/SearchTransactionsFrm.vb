@@ -159,9 +159,9 @@ Public Class SearchTransactionsFrm
         End If
         ' The amount is compared against both Debit and Credit, so either side matches.
         ' Non-numeric text clears the box and adds no amount condition. An unset filter string
-        ' adds nothing to the query.
+        ' adds nothing to the query. Str writes the number with a "." whatever the culture.
         If IsNumeric(TextBox1.Text.Trim) Then
-            strAmnt = " and (Debit = " & Convert.ToDouble(CDec(TextBox1.Text.Trim)) & " or credit = " & Convert.ToDouble(CDec(TextBox1.Text.Trim)) & ") "
+            strAmnt = " and (Debit = " & Str(Convert.ToDouble(CDec(TextBox1.Text.Trim))) & " or credit = " & Str(Convert.ToDouble(CDec(TextBox1.Text.Trim))) & ") "
         Else
             TextBox1.Text = ""
         End If
@@ -170,9 +170,10 @@ Public Class SearchTransactionsFrm
             strMemo = " and TMemo like '%" + TextBox3.Text.Trim.Replace("'", "''") + "%' "
         End If
         tbl = New DataTable
+        ' The escaped slashes stay slashes whatever the culture's date separator.
         strSearchCmd = "select Account, TDate, Debit, Credit, TransNo, EntryWindow, PagePosition, RecordNo, TMemo from Transactions " & _
-            "where TDate >= #" + Format(DateTimePicker1.Value, "yyyy/MM/dd") + "# " + _
-                  "and TDate <= #" + Format(DateTimePicker2.Value, "yyyy/MM/dd") + "#" + strAcct + strAmnt + strMemo + _
+            "where TDate >= #" + Format(DateTimePicker1.Value, "yyyy\/MM\/dd") + "# " + _
+                  "and TDate <= #" + Format(DateTimePicker2.Value, "yyyy\/MM\/dd") + "#" + strAcct + strAmnt + strMemo + _
                   "order by TDate, TransNo, RecordNo, EntryWindow, PagePosition"
 
         tbl = transDB.GetTransactionTable(strSearchCmd)

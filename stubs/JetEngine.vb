@@ -26,8 +26,8 @@ Namespace JetEngine
         End Function
 
         ''' <summary>
-        ''' Rewrites Jet SQL outside its '...' literals: #yyyy/MM/dd# (the separator follows the
-        ''' culture) becomes the text in which the provider stores dates, so that TDate &lt;= #d#
+        ''' Rewrites Jet SQL outside its '...' literals: #yyyy/MM/dd# (the separator may also be
+        ''' . or -) becomes the text in which the provider stores dates, so that TDate &lt;= #d#
         ''' includes day d; left( and isnull(, keywords in SQLite, go to the functions below.
         ''' </summary>
         Public Shared Function ToSqlite(ByVal sql As String) As String

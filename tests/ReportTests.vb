@@ -70,6 +70,7 @@ Public Class ReportTests
                    Dim ledger = Books.DrillDown(report, 1)
                    Assert.Equal("Report - General Ledger", ledger.Text)
                    Assert.Equal("1102 Bank Total||500.10|300.25|199.85", Books.Rows(ledger).Last())
+                   Books.InHungarian(Sub() Assert.Equal("Total|800,35|800,35", Books.Rows(Books.Report(App.Main.MenuItem32)).Last()))
                End Sub)
     End Sub
 
@@ -156,6 +157,7 @@ Public Class ReportTests
                    Assert.Equal({"1102 Bank G1", "1102 Bank G3", "1102 Bank G2"}, search("1102 Bank", "", ""))
                    Assert.Equal({"8101 Rent G2", "1102 Bank G2"}, search("", "200.05", ""))
                    Assert.Equal({"1101 Cash G3", "1102 Bank G3"}, search("", "", "withdraw"))
+                   Books.InHungarian(Sub() Assert.Equal({"8101 Rent G2", "1102 Bank G2"}, search("", "200,05", "")))
                    Ui.Messages.Clear()
                    Assert.Empty(search("5101 Sales", "", "Rent"))
                    Assert.Equal({"No transaction found."}, Ui.Messages)
@@ -209,4 +211,17 @@ Friend Module Books
         Drive.Raise(report.ListView1, "OnDoubleClick")
         Return ReportFrm.GetOpenedForm().Cast(Of ReportFrm).Last()
     End Function
+
+    ''' <summary>
+    ''' Runs body in a culture with a decimal comma and ". " between the parts of a date.
+    ''' </summary>
+    Sub InHungarian(ByVal body As Action)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("hu-HU")
+        Try
+            body()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 End Module

@@ -114,7 +114,7 @@ Partial Class GeneralJournalFrm
         'Button2
         '
         Me.Button2.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button2.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Button2.DialogResult = System.Windows.Forms.DialogResult.None
         Me.Button2.Location = New System.Drawing.Point(484, 340)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(84, 20)

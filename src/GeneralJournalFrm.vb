@@ -100,7 +100,7 @@ Public Class GeneralJournalFrm
         Dim fdwClipPrecision As Byte
         Dim fdwQuality As Byte
         Dim fdwPitchAndFamily As Byte
-        <VBFixedString(32)> Dim lpszFace As String
+        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=32)> Dim lpszFace As String
     End Structure
 
     Private Sub SetHeaderFontStyle()
@@ -131,8 +131,10 @@ Public Class GeneralJournalFrm
     End Sub
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' Releases the GDI font handle made for the list header.
-        If hHeaderFont > 0 Then Call DeleteObject(hHeaderFont)
+        ' Releases the GDI font handle made for the list header of a hidden form. This runs before
+        ' the prompt of GeneralJournalFrm_Closing, which may keep the form shown, so a shown form
+        ' keeps its font until SetHeaderFontStyle replaces it.
+        If hHeaderFont > 0 And Not Visible Then Call DeleteObject(hHeaderFont) : hHeaderFont = 0
     End Sub
 
     Public Sub New()
@@ -705,7 +707,8 @@ Public Class GeneralJournalFrm
             Dim deletedStatus As String
 
             ' "Deleted" becomes "Yes" only when no current lines remain, which is what Go To looks
-            ' for when it refuses to reopen a number.
+            ' for when it refuses to reopen a number. Otherwise a line deleted on its own keeps its
+            ' "No".
             If AuditInsertTrans.Count = 0 Then
                 deletedStatus = "Yes"
             End If
@@ -721,7 +724,7 @@ Public Class GeneralJournalFrm
             For i = 0 To tempDeletedTrans.Count - 1
                 tempDeletedTrans.Item(i)("OriginalFlag") = "O"
                 tempDeletedTrans.Item(i)("AuditTrailNo") = ai
-                tempDeletedTrans.Item(i)("Deleted") = deletedStatus
+                If deletedStatus <> "" Then tempDeletedTrans.Item(i)("Deleted") = deletedStatus
                 AuditTrailTable.Rows.Add(CType(tempDeletedTrans.Item(i), DataRow))
             Next
             For i = 0 To AuditInsertTrans.Count - 1

@@ -62,7 +62,7 @@ Public Class JournalEntryFrm
         Dim fdwClipPrecision As Byte
         Dim fdwQuality As Byte
         Dim fdwPitchAndFamily As Byte
-        <VBFixedString(LF_FACESIZE)> Dim lpszFace As String
+        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=LF_FACESIZE)> Dim lpszFace As String
     End Structure
 
     Public Sub New()
@@ -928,7 +928,7 @@ Public Class JournalEntryFrm
                 (Not IsNothing(ListView1.Items(j).Tag)) AndAlso (ListView1.Items(j).Tag.ToString.StartsWith("H") Or ListView1.Items(j).Tag.ToString.StartsWith("C") Or ListView1.Items(j).Tag.ToString.StartsWith("N")) = False Then
 
                 If Trim(ListView1.Items(j).Text) = "" Then
-                    If Val(ListView1.GetCell(j, 1)) = 0 And Val(ListView1.GetCell(j, 2)) = 0 And ListView1.GetCell(j, 3) = "" And Val(ListView1.GetCell(j, 4)) = 0 And ListView1.GetCell(j, 5) = "" Then
+                    If Val(ListView1.GetCell(j, 1)) = 0 And ListView1.GetCell(j, 2) = "" Then
                         ListView1.Focus()
                         ListView1.DelHeaderTransaction(ListView1.GetActiveHeaderIndex(j), ListView1.Items(j))
                         ListView1.DelRow(j)
@@ -1152,10 +1152,12 @@ Public Class JournalEntryFrm
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
-        ' The header font is freed every time the form closes or hides. SetHeaderFontStyle makes a
+        ' The header font is freed once JournalEntryFrm_Closing, which runs first, has hidden the
+        ' form; a close answered Cancel keeps the form and its font. SetHeaderFontStyle makes a
         ' new one when the form becomes visible again.
-        If hHeaderFont > 0 Then
+        If hHeaderFont > 0 And Not Visible Then
             DeleteObject(hHeaderFont)
+            hHeaderFont = 0
         End If
 
     End Sub

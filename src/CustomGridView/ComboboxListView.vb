@@ -963,7 +963,7 @@ Public Class ComboboxListView
             SendKeys.Send("{TAB}")
             Exit Sub
         ElseIf e.KeyChar = Chr(27) Then
-            cbTextbox.Text = Trim(GetCell(ActiveRow, ActiveColumn))
+            cbCheckBox.Checked = (Trim(GetCell(ActiveRow, ActiveColumn)) = "Yes")
             Me.Focus()
             'this one isn't working
             e.Handled = True

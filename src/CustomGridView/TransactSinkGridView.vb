@@ -149,11 +149,12 @@ Public Class TransactSinkGridView
         If cd("Tax3") <> "" Then Tax(3) = Val(cd("Percentage3")) / 100 : TaxName(3) = CStr(cd("Tax3"))
 
         ' Find the IRD code for the current combobox entry
-        Attvalue = AccountList.GetAccountNode("A" & acc.Substring(0, acc.IndexOf(" ")))
+        ' Typed text that is no account finds no node and keeps no tax rows.
+        Attvalue = AccountList.GetAccountNode("A" & Split(acc, " ")(0))
 
         ' Loop through the tax rows to compare and delete nonexistent tax rows
         For i = 1 To 3
-            If Not IsNothing(Attvalue.Attributes("Tax" & i)) AndAlso Attvalue.Attributes("Tax" & i).InnerText = "Y" Then
+            If Not IsNothing(Attvalue) AndAlso Not IsNothing(Attvalue.Attributes("Tax" & i)) AndAlso Attvalue.Attributes("Tax" & i).InnerText = "Y" Then
                 ' TaxCount counts the enabled taxes so far, so a missing tax row is inserted at
                 ' row + TaxCount and tax rows stay in 2201, 2202, 2203 order. For example, with
                 ' Tax1 and Tax3 enabled and only the 2201 row present, the 2203 row goes in at row

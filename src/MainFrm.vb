@@ -242,5 +242,14 @@ Partial Public Class MainFrm
   Friend WithEvents ToolBarButton7 As System.Windows.Forms.ToolBarButton
   Friend WithEvents StatusBarPanel1 As System.Windows.Forms.StatusBarPanel
   Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
+  ''' <summary>
+  ''' Public, unlike most fields here, so code outside this assembly can reach the status bar.
+  ''' Narrowing it to Friend breaks any such caller.
+  ''' </summary>
+  Public WithEvents StatusBar1 As StatusBar
+  ''' <summary>
+  ''' Public for the same reason as StatusBar1.
+  ''' </summary>
+  Public WithEvents Panel1 As System.Windows.Forms.Panel
 
 End Class

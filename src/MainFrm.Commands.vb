@@ -11,9 +11,6 @@ Partial Public Class MainFrm
         Return s
     End Function
 
-    '旧版本调整工具条高度 BEGIN
-    '旧版本调整工具条高度 END
-
 #End Region
 
     ''' <summary>

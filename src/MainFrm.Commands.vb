@@ -473,33 +473,33 @@ Partial Public Class MainFrm
     ''' with Width 1024, Panel1 150 wide, ClientSize.Height 700, status bar 22 and ToolBarHeight 28,
     ''' that is 856 by 642. Passing Nothing fills every child and moves it to 0,0.
     ''' </summary>
-    Public Sub AdjustMDIChildrenSize(ByVal sender As Object)
+    Public Sub AdjustMDIChildrenSize(ByVal child As Object)
         Dim i As Integer
         Dim x As Integer
         If Panel1.Visible = True Then x = Panel1.Width Else x = 0
         If ToolBar1.Visible = True Then i = ToolBarHeight Else i = 0
-        If sender Is Nothing Then
+        If child Is Nothing Then
             For Each oform As Form In Me.MdiChildren
                 oform.Left = 0
                 oform.Top = 0
                 oform.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
             Next
         Else
-            ' Option Strict is Off, so sender is late bound and must expose lastsize and
+            ' Option Strict is Off, so child is late bound and must expose lastsize and
             ' lastlocation, or this throws at run time. A lastsize of 0 by 0 means the child was
             ' never sized, so it gets the full area.
-            If sender.lastsize.height = 0 And sender.lastsize.width = 0 Then
-                sender.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
-                sender.left = 0 : sender.top = 0
+            If child.lastsize.height = 0 And child.lastsize.width = 0 Then
+                child.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
+                child.left = 0 : child.top = 0
             Else
                 ' The child is refitted when its saved size is larger than the area in height or
                 ' width. Otherwise the saved size and location are restored unchanged.
-                If sender.lastsize.height > ClientSize.Height - StatusBar1.Height - i - 8 Or sender.lastsize.width > Me.Width - x - 18 Then
-                    sender.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
-                    sender.left = 0 : sender.top = 0
+                If child.lastsize.height > ClientSize.Height - StatusBar1.Height - i - 8 Or child.lastsize.width > Me.Width - x - 18 Then
+                    child.Size = New Size(Me.Width - x - 18, ClientSize.Height - StatusBar1.Height - i - 8)
+                    child.left = 0 : child.top = 0
                 Else
-                    sender.size = sender.lastsize
-                    sender.location = sender.lastlocation
+                    child.size = child.lastsize
+                    child.location = child.lastlocation
                 End If
             End If
         End If

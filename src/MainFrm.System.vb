@@ -91,10 +91,10 @@ Partial Public Class MainFrm
         If MenuItem35.Checked Then
             For i = 0 To ListView1.Items.Count - 1
                 If ListView1.Items(i).ForeColor.ToString() = OverDueTaskColor.ToString() Then
-                    Dim setupForm As TaskReminderFrm = New TaskReminderFrm(CStr(ListView1.Items(i).Tag))
-                    setupForm.Label1.Text = "Task '" & ListView1.Items(i).Tag & " " & ListView1.Items(i).SubItems(1).Text & "' is due!"
-                    setupForm.ShowDialog()
-                    If setupForm.RadioButton1.Checked Then
+                    Dim reminderForm As TaskReminderFrm = New TaskReminderFrm(CStr(ListView1.Items(i).Tag))
+                    reminderForm.Label1.Text = "Task '" & ListView1.Items(i).Tag & " " & ListView1.Items(i).SubItems(1).Text & "' is due!"
+                    reminderForm.ShowDialog()
+                    If reminderForm.RadioButton1.Checked Then
                         MenuItem35.Checked = True
                     Else
                         ' Choosing the other option stops the remaining reminders. Setting Checked
@@ -235,11 +235,11 @@ Partial Public Class MainFrm
         If (CloseMDIChildren()) Then
             Me.ListView1.Items.Clear()
 
-            Dim SetupMDIChildChild As SetupForm = New SetupForm(SoftwarePath, "NewCompany")
-            SetupMDIChildChild.StartPosition = FormStartPosition.CenterParent
-            Select Case SetupMDIChildChild.ShowDialog()
+            Dim newCompanyForm As SetupForm = New SetupForm(SoftwarePath, "NewCompany")
+            newCompanyForm.StartPosition = FormStartPosition.CenterParent
+            Select Case newCompanyForm.ShowDialog()
                 Case DialogResult.OK
-                    OpenCompany(SetupMDIChildChild.NewCompanyPath)
+                    OpenCompany(newCompanyForm.NewCompanyPath)
                 Case Else
                     ShowOpenDialog()
             End Select
@@ -441,8 +441,8 @@ Partial Public Class MainFrm
     End Sub
 
     Private Sub MenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem19.Click
-        Dim AboutFormForm As AboutFrm = New AboutFrm()
-        AboutFormForm.ShowDialog()
+        Dim aboutForm As AboutFrm = New AboutFrm()
+        aboutForm.ShowDialog()
     End Sub
 
 
@@ -478,14 +478,14 @@ Partial Public Class MainFrm
         End If
 
         If (Not System.IO.Directory.Exists(SoftwarePath + "\Data\Backup\")) Then
-            Dim di As System.IO.DirectoryInfo = System.IO.Directory.CreateDirectory(SoftwarePath + "\Data\Backup\")
+            System.IO.Directory.CreateDirectory(SoftwarePath + "\Data\Backup\")
         End If
 
-        Dim BackupFormChild As BackupFrm = New BackupFrm()
+        Dim backupForm As BackupFrm = New BackupFrm()
         ' The suggested name is the formatted company name plus ".eab".
-        BackupFormChild.TextBox1.Text = SharedFunctions.FormatCompanyName(CompanyTable.Rows(0)("CompanyName")) & ".eab"
-        BackupFormChild.TextBox2.Text = SoftwarePath + "\Data\Backup"
-        BackupFormChild.ShowDialog()
+        backupForm.TextBox1.Text = SharedFunctions.FormatCompanyName(CompanyTable.Rows(0)("CompanyName")) & ".eab"
+        backupForm.TextBox2.Text = SoftwarePath + "\Data\Backup"
+        backupForm.ShowDialog()
 
     End Sub
 
@@ -506,22 +506,20 @@ Partial Public Class MainFrm
             OpenFileDialog1.FileName = ""
             OpenFileDialog1.Filter = "DoMy Accounting Backup Files (*.eab)|*.eab"
             OpenFileDialog1.RestoreDirectory = True
-            Dim dialog As DialogResult = OpenFileDialog1.ShowDialog()
-
-            Select Case dialog
+            Select Case OpenFileDialog1.ShowDialog()
                 Case DialogResult.OK
 
                     Dim backupForm As BackupFrm = New BackupFrm()
-                    Dim dbTempPath As String = backupForm.RestoreFile(OpenFileDialog1.FileName, SoftwarePath, Me)
+                    Dim filename As String = backupForm.RestoreFile(OpenFileDialog1.FileName, SoftwarePath, Me)
 
                     ' RestoreFile signals failure with the literal string "Null", not Nothing.
-                    If dbTempPath = "Null" Then
+                    If filename = "Null" Then
                         ShowOpenDialog()
                     Else
                         Me.ListView1.Items.Clear()
-                        OpenCompany(dbTempPath)
+                        OpenCompany(filename)
                         ' Only when the restored company opened: OpenCompany sets its DB folder and list.
-                        If TAccountList.getObjects().Count > 0 AndAlso DatabasePath = dbTempPath.Substring(0, dbTempPath.LastIndexOf("\")) & "\DB\" Then
+                        If TAccountList.getObjects().Count > 0 AndAlso DatabasePath = filename.Substring(0, filename.LastIndexOf("\")) & "\DB\" Then
                             MessageBox.Show("Restore completed successfully.", "Restore", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
                     End If

@@ -128,11 +128,11 @@ Module SharedFunctions
         ' Keeps the number with its trailing space, e.g. "1010 Cash" becomes "1010 ". The LIKE
         ' then matches "1010 ..." but not "10100 ...".
         account = account.Substring(0, account.IndexOf(" ") + 1)
-        Dim ll As DataRow() = tbl.Select("Account LIKE '" & account & "%'")
-        If ll.Length > 0 Then
+        Dim rows As DataRow() = tbl.Select("Account LIKE '" & account & "%'")
+        If rows.Length > 0 Then
             ' Only the first matching row counts. A balance is Debit minus Credit, so credit
             ' balances come out negative.
-            Return Val(ll(0)("Debit").ToString) - Val(ll(0)("Credit").ToString)
+            Return Val(rows(0)("Debit").ToString) - Val(rows(0)("Credit").ToString)
         End If
         Return 0
     End Function
@@ -375,11 +375,9 @@ Module SharedFunctions
     Public Sub AddCRParameter(ByVal crReport As ReportDocument, ByVal itemName As String, ByVal itemValue As String)
         Dim v1 As New CrystalDecisions.Shared.ParameterDiscreteValue
         v1.Value = itemValue
-        Dim pa1 As CrystalDecisions.CrystalReports.Engine.ParameterFieldDefinitions
         Dim pf1 As CrystalDecisions.CrystalReports.Engine.ParameterFieldDefinition
         Dim ps1 As CrystalDecisions.Shared.ParameterValues
-        pa1 = crReport.DataDefinition.ParameterFields
-        pf1 = pa1.Item(itemName)
+        pf1 = crReport.DataDefinition.ParameterFields.Item(itemName)
         ps1 = pf1.CurrentValues
         ' The value is added to the parameter's current values and then applied. itemName must be
         ' a parameter defined in the report.

@@ -44,11 +44,11 @@ Public Module Ui
                                                           End Try
                                                       End Sub))
         Dim returned As Boolean = done.AsyncWaitHandle.WaitOne(180000)
-        Dim left As String = String.Join(", ", Unexpected) & String.Join(", ", Answers.Select(Function(a) a.Key.Name))
+        Dim unanswered As String = String.Join(", ", Unexpected) & String.Join(", ", Answers.Select(Function(a) a.Key.Name))
         Unexpected.Clear() : Answers.Clear() : Replies.Clear()
         If Not returned Then Throw New TimeoutException("The program did not return.")
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
-        If left <> "" Then Throw New Xunit.Sdk.XunitException("Dialogs not answered as expected: " & left)
+        If unanswered <> "" Then Throw New Xunit.Sdk.XunitException("Dialogs not answered as expected: " & unanswered)
     End Sub
 
     Private Sub Start()
@@ -77,9 +77,9 @@ Public Module Ui
         Next
         If dialog Is Nothing Then Return
         Handled.Add(dialog)
-        Dim text As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        If text IsNot Nothing Then
-            Messages.Add(CStr(text.GetValue(dialog)))
+        Dim textField As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        If textField IsNot Nothing Then
+            Messages.Add(CStr(textField.GetValue(dialog)))
             If Replies.Count > 0 Then
                 dialog.DialogResult = Replies.Dequeue()
             ElseIf Messages.Last() = "Do you want to save your changes?" Then

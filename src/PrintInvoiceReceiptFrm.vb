@@ -82,10 +82,10 @@ Public Class PrintInvoiceReceiptFrm
     End Sub
 
     Private Sub ListView1_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles ListView1.ItemCheck
-        Dim IndentString As String = ListView1.Items(e.Index).ForeColor.ToString
+        Dim ForeColorString As String = ListView1.Items(e.Index).ForeColor.ToString
         ' A row in the default text colour passes its new check state to up to three following
         ' rows. It stops at the next default-coloured row or at the end of the list.
-        If IndentString = SystemColors.WindowText.ToString Then
+        If ForeColorString = SystemColors.WindowText.ToString Then
             For i As Integer = 1 To 3
                 If ListView1.Items.Count <= (e.Index + i) Then Exit For
                 Dim ItemColor As Color = ListView1.Items(e.Index + i).ForeColor
@@ -255,9 +255,9 @@ Public Class PrintInvoiceReceiptFrm
                 sender.SelectionStart = SelectStart + 1
                 Exit Sub
             End If
-            Dim AcctTable As DataTable = TAccountList.getSingletonObject.CompanyInfoDataset.Tables("ReceiptInvoiceNameTable")
+            Dim NameTable As DataTable = TAccountList.getSingletonObject.CompanyInfoDataset.Tables("ReceiptInvoiceNameTable")
             Dim strFound As String
-            strFound = SharedFunctions.FindStartStringInTable(AcctTable, SearchString)
+            strFound = SharedFunctions.FindStartStringInTable(NameTable, SearchString)
             If strFound <> "" Then
                 ' The rest of the found name is appended and selected, so the next keystroke
                 ' replaces it. For example, typing "No" with "North Office" saved shows "North

@@ -280,8 +280,8 @@ Public Class ReportFrm
 
     Private Sub DateTimePickers_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker1.KeyPress, DateTimePicker2.KeyPress
 
-        ' ChrW(13) is Enter. Marking it handled stops the key from being processed further.
-        If e.KeyChar = ChrW(13) Then
+        ' Marking it handled stops the key from being processed further.
+        If e.KeyChar = ChrW(Keys.Enter) Then
             Me.Button3.Focus()
             Button3_Click(sender, e)
             e.Handled = True
@@ -425,13 +425,13 @@ Public Class ReportFrm
     ''' Rows with empty text, bold rows and untagged rows do nothing.
     ''' </summary>
     Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.DoubleClick
-        Dim num As Integer
+        Dim rowIndex As Integer
         Dim tempPage As JournalEntryFrm
 
         If ListView1.SelectedItems.Count > 0 Then
             If ListView1.SelectedItems(0).Text <> "" Then
                 Me.Cursor = Cursors.WaitCursor
-                num = ListView1.SelectedIndices(0)
+                rowIndex = ListView1.SelectedIndices(0)
 
                 If ListBox1.SelectedIndex = 0 And ListView1.SelectedItems(0).Font.Bold = False Then 'if it is General Journal Double Click
                     If ListView1.SelectedItems(0).Tag.chars(0) = "I" Then
@@ -860,7 +860,7 @@ Public Class ReportFrm
         Dim BTempString As String
         Dim tempString As String
         Dim tempArrList As ArrayList
-        Dim AllAccountTotal, creditTotal, creditGrandTotal As Double
+        Dim AllAccountTotal, creditTotal, debitTotal As Double
         Dim i, noCBA As Integer
         Dim GLTable As New DataTable
 
@@ -944,26 +944,24 @@ Public Class ReportFrm
         ' An empty filter lists every header. A filter without SelectedParentAccount lists
         ' nothing.
         If AccQueryString = "" Then
-            ' noCBA is reused as the loop index. Its count was only needed to choose the order
-            ' above. Only even-indexed Headers entries are visited, here and in the income
+            ' Only even-indexed Headers entries are visited, here and in the income
             ' statement and balance sheet loops.
-            For noCBA = 0 To AccountList.Headers.Count - 1 Step 2
-                tempArrList = AddAccountToGeneralLedger(AccountList.Headers.Item(noCBA).headernode, 0, GLTable, tempTable)
-                ' Item(1) is the debit total and Item(2) the credit total, whatever these
-                ' variables are called.
+            For i = 0 To AccountList.Headers.Count - 1 Step 2
+                tempArrList = AddAccountToGeneralLedger(AccountList.Headers.Item(i).headernode, 0, GLTable, tempTable)
+                ' Item(1) is the debit total and Item(2) the credit total.
                 AllAccountTotal = AllAccountTotal + tempArrList.Item(0)
-                creditGrandTotal = creditGrandTotal + tempArrList.Item(1)
+                debitTotal = debitTotal + tempArrList.Item(1)
                 creditTotal = creditTotal + tempArrList.Item(2)
             Next
         ElseIf Not IsNothing(SelectedParentAccount) Then
 
             If SelectedParentAccount.Count > 0 Then
-                For noCBA = 0 To SelectedParentAccount.Count - 1
-                    Dim tempNode As Xml.XmlNode = AccountList.GetAccountNode("A" & SelectedParentAccount.Item(noCBA))
+                For i = 0 To SelectedParentAccount.Count - 1
+                    Dim tempNode As Xml.XmlNode = AccountList.GetAccountNode("A" & SelectedParentAccount.Item(i))
 
                     tempArrList = AddAccountToGeneralLedger(tempNode, 0, GLTable, tempTable)
                     AllAccountTotal = AllAccountTotal + tempArrList.Item(0)
-                    creditGrandTotal = creditGrandTotal + tempArrList.Item(1)
+                    debitTotal = debitTotal + tempArrList.Item(1)
                     creditTotal = creditTotal + tempArrList.Item(2)
                 Next
             End If
@@ -989,7 +987,7 @@ Public Class ReportFrm
     Private Function AddAccountToGeneralLedger(ByVal node As Xml.XmlNode, ByVal level As Integer, ByVal tbl As DataTable, ByVal BeginingBalanceTBL As DataTable) As ArrayList
         Dim tempList As New ArrayList
         Dim tempArrList As New ArrayList
-        Dim noCBA As Integer
+        Dim nodeLevel As Integer
         Dim i As Integer
         Dim oppBalance As Boolean
 
@@ -1007,7 +1005,7 @@ Public Class ReportFrm
         Dim tLine As ListViewItem
         Dim tempRow As DataRow
         Dim tempLine As ListViewItem
-        noCBA = level
+        nodeLevel = level
         Dim Balance, creditTotal, debitTotal As Double
         Dim otherBalance, otherDebitTotal, otherCreditTotal As Double
 
@@ -1018,7 +1016,7 @@ Public Class ReportFrm
 
         If Not node.ParentNode.ParentNode.ParentNode Is AccountList.Doc Then
             tLine = New ListViewItem
-            tLine.Text = Space(4 * noCBA) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText
+            tLine.Text = Space(INDENT * nodeLevel) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText
             tLine.Font = BoldFont
             tLine.SubItems.Add("")
             tLine.SubItems.Add("")
@@ -1073,7 +1071,7 @@ Public Class ReportFrm
             If tarray.Length > 0 Then
                 tLine = New ListViewItem
                 tLine.Font = BoldFont
-                tLine.Text = Space(4 * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Other"
+                tLine.Text = Space(INDENT * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Other"
                 tLine.SubItems.Add("")
                 tLine.SubItems.Add("")
                 tLine.SubItems.Add("")
@@ -1094,7 +1092,7 @@ Public Class ReportFrm
                 PrintTable.Rows.Add(tempRow)
                 For i = 0 To tarray.Length - 1
                     tLine = New ListViewItem
-                    tLine.Text = Space(4 * (1 + level)) & tarray(i).Item("Account").ToString
+                    tLine.Text = Space(INDENT * (1 + level)) & tarray(i).Item("Account").ToString
                     tLine.SubItems.Add(Format(tarray(i).Item("TDate"), "dd/MM/yyyy"))
                     tLine.SubItems.Add(SharedFunctions.FormatNumberString(tarray(i).Item("Debit")))
                     tLine.SubItems.Add(SharedFunctions.FormatNumberString(tarray(i).Item("Credit")))
@@ -1123,7 +1121,7 @@ Public Class ReportFrm
                 AddLine(tempList)
                 tLine = New ListViewItem
                 tLine.Font = BoldFont
-                tLine.Text = Space(4 * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Other Total"
+                tLine.Text = Space(INDENT * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Other Total"
                 tLine.SubItems.Add("")
                 tLine.SubItems.Add(SharedFunctions.FormatNumberString(otherDebitTotal))
                 tLine.SubItems.Add(SharedFunctions.FormatNumberString(otherCreditTotal))
@@ -1158,7 +1156,7 @@ Public Class ReportFrm
             'the below is the normal process to extract non-control account without sub account (control account has sub-account under it)
             For i = 0 To tarray.Length - 1
                 tLine = New ListViewItem
-                tLine.Text = Space(4 * (1 + level)) & tarray(i).Item("Account").ToString
+                tLine.Text = Space(INDENT * (1 + level)) & tarray(i).Item("Account").ToString
                 tLine.SubItems.Add(Format(tarray(i).Item("TDate"), "dd/MM/yyyy"))
                 tLine.SubItems.Add(SharedFunctions.FormatNumberString(tarray(i).Item("Debit")))
                 tLine.SubItems.Add(SharedFunctions.FormatNumberString(tarray(i).Item("Credit")))
@@ -1190,7 +1188,7 @@ Public Class ReportFrm
         'Add the Control account total balance
         If Not node.ParentNode.ParentNode.ParentNode Is AccountList.Doc Then
 
-            If ShowInactiveAccount = False And ListView1.Items.Item(ListView1.Items.Count - 1).Text = Space(4 * noCBA) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText And (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count < 5 Or (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count = 5 AndAlso Val(ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Item(4).Text) = 0)) Then
+            If ShowInactiveAccount = False And ListView1.Items.Item(ListView1.Items.Count - 1).Text = Space(INDENT * nodeLevel) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText And (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count < 5 Or (ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Count = 5 AndAlso Val(ListView1.Items.Item(ListView1.Items.Count - 1).SubItems.Item(4).Text) = 0)) Then
                 ListView1.Items.Item(ListView1.Items.Count - 1).Remove()
                 PrintTable.Rows.RemoveAt(PrintTable.Rows.Count - 1)
             Else
@@ -1205,7 +1203,7 @@ Public Class ReportFrm
 
                 AddLine(tempList)
                 tLine = New ListViewItem
-                tLine.Text = Space(4 * noCBA) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Total"
+                tLine.Text = Space(INDENT * nodeLevel) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Total"
                 tLine.Font = BoldFont
 
                 tLine.SubItems.Add("")
@@ -1259,8 +1257,8 @@ Public Class ReportFrm
 
         tLine = New ListViewItem
 
-        tLine.Text = Space(4 * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText
-        tempString = Space(4 * level) & " " & node.Attributes("Name").InnerText
+        tLine.Text = Space(INDENT * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText
+        tempString = Space(INDENT * level) & " " & node.Attributes("Name").InnerText
         tempRow = PrintTable.NewRow()
         tempRow.Item("Account") = tempString
 
@@ -1310,8 +1308,8 @@ Public Class ReportFrm
 
                 If tAccBalance <> 0 Then
                     tLine = New ListViewItem
-                    tLine.Text = Space(4 * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Other"
-                    tempString = Space(4 * level) & " " & node.Attributes("Name").InnerText & " Other"
+                    tLine.Text = Space(INDENT * level) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Other"
+                    tempString = Space(INDENT * level) & " " & node.Attributes("Name").InnerText & " Other"
                     tLine.SubItems.Add(SharedFunctions.FormatNumberString(tAccBalance))
                     tLine.Tag = "1"
                     ListView1.Items.Add(tLine)
@@ -1338,8 +1336,8 @@ Public Class ReportFrm
                 End If
                 AddLine(tempArrList)
                 tLine = New ListViewItem
-                tLine.Text = Space(4 * (level - 1)) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Total"
-                tempString = Space(4 * (level - 1)) & " " & node.Attributes("Name").InnerText & " Total"
+                tLine.Text = Space(INDENT * (level - 1)) & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & " Total"
+                tempString = Space(INDENT * (level - 1)) & " " & node.Attributes("Name").InnerText & " Total"
                 tLine.SubItems.Add(SharedFunctions.FormatNumberString(tAccTotal))
                 ListView1.Items.Add(tLine)
 
@@ -1391,10 +1389,9 @@ Public Class ReportFrm
 
         Dim tRow As DataRow
         Dim tempString2 As String
-        Dim Total4000, TOTAL5000, TOTAL6000 As Double
+        Dim Total5000, Total6000, Total8000 As Double
         ' Only categories whose code starts with 5000, 6000 or 8000 are listed, in the order of
-        ' Categorys. Total4000 collects the 5000 group, TOTAL5000 the 6000 group and TOTAL6000 the
-        ' 8000 group.
+        ' Categorys.
         For i = 0 To AccountList.Categorys.Count - 1
             If AccountList.Categorys.Item(i).substring(0, 4) = "5000" Or _
             (AccountList.Categorys.Item(i).substring(0, 4) = "6000") Or (AccountList.Categorys.Item(i).substring(0, 4) = "8000") Then
@@ -1416,11 +1413,11 @@ Public Class ReportFrm
                     If AccountList.Headers(j).Category = AccountList.Categorys.Item(i) Then
                         tempDouble = AddAccountBalancetoListview(AccountList.Headers(j).headernode, 1, tbTable, 0)
                         If AccountList.Categorys.Item(i).substring(0, 4) = "5000" Then
-                            Total4000 = Total4000 + tempDouble
+                            Total5000 = Total5000 + tempDouble
                         ElseIf AccountList.Categorys.Item(i).substring(0, 4) = "6000" Then
-                            TOTAL5000 = TOTAL5000 + tempDouble
+                            Total6000 = Total6000 + tempDouble
                         ElseIf AccountList.Categorys.Item(i).substring(0, 4) = "8000" Then
-                            TOTAL6000 = TOTAL6000 + tempDouble
+                            Total8000 = Total8000 + tempDouble
                         End If
                     End If
                 Next
@@ -1432,11 +1429,11 @@ Public Class ReportFrm
 
                 Dim AccTotal As Double
                 If AccountList.Categorys.Item(i).substring(0, 4) = "5000" Then
-                    AccTotal = Total4000
+                    AccTotal = Total5000
                 ElseIf AccountList.Categorys.Item(i).substring(0, 4) = "6000" Then
-                    AccTotal = TOTAL5000
+                    AccTotal = Total6000
                 Else
-                    AccTotal = TOTAL6000
+                    AccTotal = Total8000
                 End If
                 tLine.Font = BoldFont
                 tLine.SubItems.Add(FormatNumber(AccTotal, 2, TriState.True, TriState.False, TriState.True))
@@ -1468,13 +1465,13 @@ Public Class ReportFrm
                         tLine.Text = "GROSS PROFIT"
                         ' Gross profit is the 5000 total minus the 6000 total. It is written only
                         ' after a category that is directly followed by the 8000 category.
-                        tLine.SubItems.Add(FormatNumber(Total4000 - TOTAL5000, 2, TriState.True, TriState.False, TriState.True))
+                        tLine.SubItems.Add(FormatNumber(Total5000 - Total6000, 2, TriState.True, TriState.False, TriState.True))
                         ListView1.Items.Add(tLine)
 
                         tRow = PrintTable.NewRow
                         tRow.Item("Account") = tLine.Text
 
-                        tRow.Item("Balance") = Total4000 - TOTAL5000
+                        tRow.Item("Balance") = Total5000 - Total6000
                         tRow.Item("Format") = "BL"
                         PrintTable.Rows.Add(tRow)
 
@@ -1497,12 +1494,12 @@ Public Class ReportFrm
         tLine.Text = "NET ORDINARY INCOME"
         ' Example: 10,000 in 5000, 4,000 in 6000 and 2,500 in 8000 gives a gross profit of 6,000
         ' and net ordinary income of 3,500.
-        tLine.SubItems.Add(FormatNumber(Total4000 - TOTAL5000 - TOTAL6000, 2, TriState.True, TriState.False, TriState.True))
+        tLine.SubItems.Add(FormatNumber(Total5000 - Total6000 - Total8000, 2, TriState.True, TriState.False, TriState.True))
         ListView1.Items.Add(tLine)
 
         tRow = PrintTable.NewRow
         tRow.Item("Account") = tLine.Text
-        tRow.Item("Balance") = Total4000 - TOTAL5000 - TOTAL6000
+        tRow.Item("Balance") = Total5000 - Total6000 - Total8000
         tRow.Item("Format") = "BL"
         PrintTable.Rows.Add(tRow)
 
@@ -1524,7 +1521,7 @@ Public Class ReportFrm
 
         tRow = PrintTable.NewRow
         tRow.Item("Account") = tLine.Text
-        tRow.Item("Balance") = Total4000 - TOTAL5000 - TOTAL6000
+        tRow.Item("Balance") = Total5000 - Total6000 - Total8000
         tRow.Item("Format") = "BD"
 
         PrintTable.Rows.Add(tRow)

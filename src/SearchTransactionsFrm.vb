@@ -46,7 +46,7 @@ Public Class SearchTransactionsFrm
     End Sub
 
     Private Sub ComboBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox1.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             Button1_Click(sender, e)
             e.Handled = True
             Exit Sub
@@ -58,7 +58,7 @@ Public Class SearchTransactionsFrm
         e.KeyChar = "$"c Or e.KeyChar = "#"c Or e.KeyChar = Chr(16) Or _
         Asc(e.KeyChar) = 24 Or Asc(e.KeyChar) = 3 Or _
         Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Or _
-        e.KeyChar = Chr(27) Or e.KeyChar = Chr(8) Then Exit Sub
+        e.KeyChar = Chr(Keys.Escape) Or e.KeyChar = Chr(Keys.Back) Then Exit Sub
         ' From here the key is handled manually. The text is rebuilt as it would be after the key
         ' replaces the current selection, and then autocompleted.
         e.Handled = True
@@ -101,7 +101,7 @@ Public Class SearchTransactionsFrm
         End If
     End Sub
     Private Sub TextBoxes_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress, TextBox3.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             Button1_Click(sender, e)
             e.Handled = True
             Exit Sub
@@ -112,7 +112,7 @@ Public Class SearchTransactionsFrm
             ' Allows digits, backspace, one "." and a single "-" at position 0. A second "." or
             ' "-" is only accepted when the selection being replaced already contains one.
             If (Not IsNumeric(e.KeyChar)) And _
-               (e.KeyChar <> ".") And (e.KeyChar <> "-") And e.KeyChar <> Chr(8) Or _
+               (e.KeyChar <> ".") And (e.KeyChar <> "-") And e.KeyChar <> Chr(Keys.Back) Or _
                e.KeyChar = "." And _
                (sender.text.indexof(".") >= 0 And _
                sender.SelectedText.IndexOf(".") < 0) Or _
@@ -125,7 +125,7 @@ Public Class SearchTransactionsFrm
         End If
     End Sub
     Private Sub DateTimePickers_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker1.KeyPress, DateTimePicker2.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             Me.Button1.Focus()
             Button1_Click(sender, e)
             e.Handled = True
@@ -260,8 +260,7 @@ Public Class SearchTransactionsFrm
             LastSize = Me.Size
         End If
         Button3_Click(sender, e)
-        Dim MainFrmCloseEvent As Boolean = MainFrm.getSingletonObject().MainFrmCloseEvent
-        If MainFrmCloseEvent Then
+        If MainFrm.getSingletonObject().MainFrmCloseEvent Then
             Me.Visible = False
             Me.DialogResult = DialogResult.None
             e.Cancel = True
@@ -280,7 +279,7 @@ Public Class SearchTransactionsFrm
         ComboBox1.Items.Clear()
         Dim i As Integer
         ' Item 0 of GeneralJournalHeader is never added.
-        For i = 1 To CInt(TAccountList.getSingletonObject.GeneralJournalHeader.Items.Count - 1)
+        For i = 1 To TAccountList.getSingletonObject.GeneralJournalHeader.Items.Count - 1
             ComboBox1.Items.Add(TAccountList.getSingletonObject.GeneralJournalHeader.Items(i).trim)
         Next
     End Sub

@@ -156,8 +156,8 @@ Public Class AccountSelectionFrm
     End Sub
 
     Private Sub AccountSelectionFrm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        ' 112 is F1. KeyPreview lets the form see it before the focused control does.
-        If e.KeyValue = 112 Then
+        ' KeyPreview lets the form see F1 before the focused control does.
+        If e.KeyValue = Keys.F1 Then
             Help.ShowHelp(Me, SharedFunctions.SoftwarePath + "\DoMyAccountingHelp.chm", "Reporting.htm")
         End If
     End Sub

@@ -239,11 +239,11 @@ Public Class AccountSetupFrm
     ''' </summary>
     Private Sub TextBoxes_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox3.KeyPress, TextBox4.KeyPress, TextBox1.KeyPress
 
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             SendKeys.Send("{TAB}")
             e.Handled = True
             Exit Sub
-        ElseIf e.KeyChar = Chr(27) Then
+        ElseIf e.KeyChar = Chr(Keys.Escape) Then
             CType(sender, TextBox).Text = ""
             e.Handled = True
             Exit Sub
@@ -256,7 +256,7 @@ Public Class AccountSetupFrm
         End If
 
         If sender Is TextBox3 Then
-            If Not (IsNumeric(e.KeyChar) Or e.KeyChar = Chr(8)) Then
+            If Not (IsNumeric(e.KeyChar) Or e.KeyChar = Chr(Keys.Back)) Then
                 Beep()
                 e.Handled = True
             End If
@@ -275,7 +275,7 @@ Public Class AccountSetupFrm
         Dim Text_Ins As String
         Dim searchResult As Integer
 
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             SendKeys.Send("{TAB}")
             e.Handled = True
             Exit Sub
@@ -283,7 +283,7 @@ Public Class AccountSetupFrm
                e.KeyChar = "!"c Or e.KeyChar = """"c Or e.KeyChar = "$"c Or e.KeyChar = "#"c Or _
                e.KeyChar = Chr(16) Or _
                Asc(e.KeyChar) = 24 Or Asc(e.KeyChar) = 3 Or Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Or _
-               e.KeyChar = Chr(27) Or e.KeyChar = Chr(8) Then
+               e.KeyChar = Chr(Keys.Escape) Or e.KeyChar = Chr(Keys.Back) Then
             Exit Sub
         End If
 
@@ -372,7 +372,7 @@ Public Class AccountSetupFrm
             ElseIf newAccountText = "<New>" Then
                 newAccountText = ""
             End If
-            If newAccountText.Length > 30 Then newAccountText = newAccountText.Substring(0, 30)
+            If newAccountText.Length > SharedFunctions.ACCOUNTNAME_MAXLENGTH Then newAccountText = newAccountText.Substring(0, SharedFunctions.ACCOUNTNAME_MAXLENGTH)
             Dim newNameString As String = ""
             If newAccountText <> "" Then newNameString = " '" & newAccountText & "'"
             If MessageBox.Show("Do you want to create a new account " & newNameString & "?", _

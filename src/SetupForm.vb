@@ -231,8 +231,7 @@ Public Class SetupForm
         If ListBox1.SelectedIndex = 0 Then
 
             ' Existing-company mode expects the company info table to hold at least one row.
-            Dim cis As DataTable = AccountList.CompanyInfoDataset.Tables(0)
-            Dim CurrentRow As DataRow = cis.Rows(0)
+            Dim CurrentRow As DataRow = AccountList.CompanyInfoDataset.Tables(0).Rows(0)
 
             TextBox1.Text = CType(CurrentRow("Name"), String)
             TextBox2.Text = CType(CurrentRow("BusinessNo"), String)
@@ -428,14 +427,14 @@ Public Class SetupForm
                 ' Edit current account
                 Dim i As Integer = lvi.Index
                 Dim sa As AccountSetupFrm = New AccountSetupFrm(ListView1.Headers(ListView1.GetActiveHeaderIndex(i)), AccountList)
-                Dim ja As String = Trim(lvi.Text)
-                sa.ModifyAccount("A" & ja.Substring(0, ja.IndexOf(" ")))
+                Dim trimmedText As String = Trim(lvi.Text)
+                sa.ModifyAccount("A" & trimmedText.Substring(0, trimmedText.IndexOf(" ")))
                 Dim result As DialogResult = sa.ShowDialog()
                 If result = Windows.Forms.DialogResult.OK Then
                     Dim offset As Integer
                     ' This keeps the row's leading indent. For "    1101 Cash" the text is 13
                     ' characters and the trimmed text 9, so 4 spaces are kept.
-                    offset = lvi.Text.Length - ja.Length
+                    offset = lvi.Text.Length - trimmedText.Length
                     lvi.Text = Space(offset) & sa.Label7.Text & sa.TextBox3.Text & " " & Trim(sa.TextBox1.Text)
                     lvi.SubItems(2).Text = Trim(sa.TextBox4.Text)
 
@@ -543,7 +542,7 @@ Public Class SetupForm
     End Sub
 
     Private Function SaveCompanyInfo() As Boolean
-        Dim flag As Boolean
+        Dim reopenCompany As Boolean
         ' The name check is skipped only for an existing company while the Chart of Accounts page
         ' is showing. A new company, or the company page, must have a non-blank name.
         If Not (FormType <> "NewCompany" AndAlso ListBox1.SelectedIndex <> 0) And Trim(TextBox1.Text) = "" Then
@@ -682,8 +681,8 @@ Public Class SetupForm
                     End If
                 End If
 
-                ' flag makes the company reopen at the end of a successful save.
-                flag = True
+                ' reopenCompany makes the company reopen at the end of a successful save.
+                reopenCompany = True
                 If MessageBox.Show("Changing Buy and Sell Goods option will reopen the current Company. " & _
                     "Do you want to continue?", "DoMy Accounting", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.No Then _
                     Return False
@@ -733,10 +732,10 @@ Public Class SetupForm
                         'Add new profile
                         CreateCompanyProfile(NewCompanyPath & "\", Trim(TextBox1.Text))
 
-                    Catch ignore As Exception
+                    Catch ex As Exception
                         ' A failed copy removes the partial new folder and ends the process. No
                         ' half-renamed company is left open.
-                        MessageBox.Show(ignore.Message)
+                        MessageBox.Show(ex.Message)
                         System.IO.Directory.Delete(NewCompanyPath, True)
                         Environment.Exit(0)
 
@@ -747,8 +746,8 @@ Public Class SetupForm
                         ' A failed delete of the old folder is only reported. Both folders then
                         ' remain on disk.
                         System.IO.Directory.Delete(oldPath, True)
-                    Catch ignore As Exception
-                        MessageBox.Show(ignore.Message)
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message)
                     End Try
 
 
@@ -759,7 +758,7 @@ Public Class SetupForm
                     dtable = AccountList.CompanyInfoDataset.Tables(0)
                     CurrentRow = dtable.Rows(0)
 
-                    flag = True
+                    reopenCompany = True
                 End If
 
 
@@ -780,8 +779,8 @@ Public Class SetupForm
                 ' directly to path.
                 CreateNewCompany(NewCompanyPath & "\DB\")
                 CreateCompanyProfile(NewCompanyPath & "\", Trim(TextBox1.Text))
-            Catch ignore As Exception
-                MessageBox.Show(ignore.Message)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
                 Environment.Exit(0)
             End Try
 
@@ -789,7 +788,7 @@ Public Class SetupForm
             AccountList = New TAccountList
             dtable = AccountList.CompanyInfoDataset.Tables(0)
             CurrentRow = dtable.NewRow()
-            flag = True
+            reopenCompany = True
 
         End If
 
@@ -853,7 +852,7 @@ Public Class SetupForm
                 tXmlNode.SetAttribute("Tax3", "")
                 tXmlNode.SetAttribute("Attributes", "R")
 
-                Dim flag2 As Boolean = False
+                Dim inserted As Boolean = False
                 Dim ChildNode As XmlElement
                 For Each ChildNode In vNode.ChildNodes
                     ' This keeps the header's children in numeric order. A new 2202 goes before
@@ -861,12 +860,12 @@ Public Class SetupForm
                     ' when no such child exists.
                     If Val(ChildNode.Attributes("Number").InnerText) > Val(tXmlNode.Attributes("Number").InnerText) Then
                         vNode.InsertBefore(tXmlNode, ChildNode)
-                        flag2 = True
+                        inserted = True
                         Exit For
                     End If
                 Next
 
-                If Not flag2 Then vNode.AppendChild(tXmlNode)
+                If Not inserted Then vNode.AppendChild(tXmlNode)
             End If
 
             ' The chart is saved and the header's cached list is refreshed on every pass. Later
@@ -893,7 +892,7 @@ Public Class SetupForm
 
         ' The company is reopened only for an existing company whose name or Buy and Sell Goods
         ' option changed.
-        If (flag = True) And (FormType <> "NewCompany") Then
+        If (reopenCompany = True) And (FormType <> "NewCompany") Then
             MainFrm.getSingletonObject.OpenCompany(NewCompanyPath)
         End If
 
@@ -941,7 +940,7 @@ Public Class SetupForm
         End If
         ' Read before the confirm step, which may save and reopen the company, and written back
         ' afterwards.
-        Dim tee As Boolean = MainFrm.getSingletonObject.MainFrmCloseEvent
+        Dim mainFrmClosing As Boolean = MainFrm.getSingletonObject.MainFrmCloseEvent
         If CompanyInfoLeaveConfirm() = Windows.Forms.DialogResult.OK Then
             ModifiedFlag = False
 
@@ -957,8 +956,8 @@ Public Class SetupForm
             ' Setting -1 lets the handler exit on the empty selection, so the next page selection
             ' triggers a fresh load.
             ListBox1.SelectedIndex = -1
-            MainFrm.getSingletonObject.MainFrmCloseEvent = tee
-            If tee = True Then
+            MainFrm.getSingletonObject.MainFrmCloseEvent = mainFrmClosing
+            If mainFrmClosing = True Then
                 MainFrm.getSingletonObject.Close()
             End If
         Else
@@ -1004,28 +1003,28 @@ Public Class SetupForm
         dtable.Rows.Add(dRow)
         Try
             dSet.WriteXml(path & SharedFunctions.FormatCompanyName(name) & ".eac")
-        Catch ignore As Exception
-            MessageBox.Show(ignore.Message)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Environment.Exit(0)
         End Try
 
     End Sub
     Private Sub CreateChartOfAccountXML(ByVal path As String)
-        Dim xmlString As XmlDataDocument = New XmlDataDocument
-        Dim xmlDoc As XmlElement = xmlString.CreateElement("ChartOfAccount")
-        xmlString.AppendChild(xmlDoc)
+        Dim xmlDoc As XmlDataDocument = New XmlDataDocument
+        Dim rootElement As XmlElement = xmlDoc.CreateElement("ChartOfAccount")
+        xmlDoc.AppendChild(rootElement)
 
         Dim xmlAccount As XmlElement
         Dim xmlSubAccount As XmlElement
 
         ' assets
-        xmlAccount = xmlString.CreateElement("A" & "1000")
+        xmlAccount = xmlDoc.CreateElement("A" & "1000")
         xmlAccount.SetAttribute("Number", "1000")
         xmlAccount.SetAttribute("Name", "ASSETS")
         xmlAccount.SetAttribute("Attributes", "R")
-        xmlString.DocumentElement.AppendChild(xmlAccount)
+        xmlDoc.DocumentElement.AppendChild(xmlAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A1100")
+        xmlSubAccount = xmlDoc.CreateElement("A1100")
         xmlSubAccount.SetAttribute("Number", "1100")
         xmlSubAccount.SetAttribute("Name", "Current Assets")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1035,7 +1034,7 @@ Public Class SetupForm
 
         Dim xmlSubSubAccount As XmlElement
 
-        xmlSubSubAccount = xmlString.CreateElement("A" & "1101")
+        xmlSubSubAccount = xmlDoc.CreateElement("A" & "1101")
         xmlSubSubAccount.SetAttribute("Name", "Cash")
         xmlSubSubAccount.SetAttribute("Number", "1101")
         xmlSubSubAccount.SetAttribute("Description", "")
@@ -1044,7 +1043,7 @@ Public Class SetupForm
 
         xmlSubAccount.AppendChild(xmlSubSubAccount)
 
-        xmlSubSubAccount = xmlString.CreateElement("A" & "1102")
+        xmlSubSubAccount = xmlDoc.CreateElement("A" & "1102")
         xmlSubSubAccount.SetAttribute("Name", "Bank")
         xmlSubSubAccount.SetAttribute("Number", "1102")
         xmlSubSubAccount.SetAttribute("Description", "")
@@ -1052,7 +1051,7 @@ Public Class SetupForm
         xmlSubSubAccount.SetAttribute("Position", "UUU")
         xmlSubAccount.AppendChild(xmlSubSubAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A1200")
+        xmlSubAccount = xmlDoc.CreateElement("A1200")
         xmlSubAccount.SetAttribute("Number", "1200")
         xmlSubAccount.SetAttribute("Name", "Accounts Receivable")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1060,7 +1059,7 @@ Public Class SetupForm
         xmlSubAccount.SetAttribute("RelationFlag", "TCN")
         xmlAccount.AppendChild(xmlSubAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A1500")
+        xmlSubAccount = xmlDoc.CreateElement("A1500")
         xmlSubAccount.SetAttribute("Number", "1500")
         xmlSubAccount.SetAttribute("Name", "Fixed Assets")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1070,13 +1069,13 @@ Public Class SetupForm
 
 
         ' liabilities
-        xmlAccount = xmlString.CreateElement("A" & "2000")
+        xmlAccount = xmlDoc.CreateElement("A" & "2000")
         xmlAccount.SetAttribute("Number", "2000")
         xmlAccount.SetAttribute("Name", "LIABILITIES")
         xmlAccount.SetAttribute("Attributes", "R")
-        xmlString.DocumentElement.AppendChild(xmlAccount)
+        xmlDoc.DocumentElement.AppendChild(xmlAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A" & "2200")
+        xmlSubAccount = xmlDoc.CreateElement("A" & "2200")
         xmlSubAccount.SetAttribute("Number", "2200")
         xmlSubAccount.SetAttribute("Name", "Current Liabilities")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1084,7 +1083,7 @@ Public Class SetupForm
         xmlSubAccount.SetAttribute("RelationFlag", "NNN")
         xmlAccount.AppendChild(xmlSubAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A" & "2500")
+        xmlSubAccount = xmlDoc.CreateElement("A" & "2500")
         xmlSubAccount.SetAttribute("Number", "2500")
         xmlSubAccount.SetAttribute("Name", "Accounts Payable")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1092,7 +1091,7 @@ Public Class SetupForm
         xmlSubAccount.SetAttribute("RelationFlag", "NVN")
         xmlAccount.AppendChild(xmlSubAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A2600")
+        xmlSubAccount = xmlDoc.CreateElement("A2600")
         xmlSubAccount.SetAttribute("Number", "2600")
         xmlSubAccount.SetAttribute("Name", "Long Term Liabilities")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1101,13 +1100,13 @@ Public Class SetupForm
         xmlAccount.AppendChild(xmlSubAccount)
 
         ' Equity
-        xmlAccount = xmlString.CreateElement("A" & "3000")
+        xmlAccount = xmlDoc.CreateElement("A" & "3000")
         xmlAccount.SetAttribute("Number", "3000")
         xmlAccount.SetAttribute("Name", "EQUITY")
         xmlAccount.SetAttribute("Attributes", "R")
-        xmlString.DocumentElement.AppendChild(xmlAccount)
+        xmlDoc.DocumentElement.AppendChild(xmlAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A" & "3100")
+        xmlSubAccount = xmlDoc.CreateElement("A" & "3100")
         xmlSubAccount.SetAttribute("Number", "3100")
         xmlSubAccount.SetAttribute("Name", "Equity (Capital)")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1116,13 +1115,13 @@ Public Class SetupForm
         xmlAccount.AppendChild(xmlSubAccount)
 
         ' revenue
-        xmlAccount = xmlString.CreateElement("A" & "5000")
+        xmlAccount = xmlDoc.CreateElement("A" & "5000")
         xmlAccount.SetAttribute("Number", "5000")
         xmlAccount.SetAttribute("Name", "REVENUE")
         xmlAccount.SetAttribute("Attributes", "R")
-        xmlString.DocumentElement.AppendChild(xmlAccount)
+        xmlDoc.DocumentElement.AppendChild(xmlAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A" & "5100")
+        xmlSubAccount = xmlDoc.CreateElement("A" & "5100")
         xmlSubAccount.SetAttribute("Number", "5100")
         xmlSubAccount.SetAttribute("Name", "Revenue(Income)")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1131,13 +1130,13 @@ Public Class SetupForm
         xmlAccount.AppendChild(xmlSubAccount)
 
         ' COST OF GOODS SOLD
-        xmlAccount = xmlString.CreateElement("A" & "6000")
+        xmlAccount = xmlDoc.CreateElement("A" & "6000")
         xmlAccount.SetAttribute("Number", "6000")
         xmlAccount.SetAttribute("Name", "COST OF GOODS SOLD")
         xmlAccount.SetAttribute("Attributes", "R")
-        xmlString.DocumentElement.AppendChild(xmlAccount)
+        xmlDoc.DocumentElement.AppendChild(xmlAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A" & "6100")
+        xmlSubAccount = xmlDoc.CreateElement("A" & "6100")
         xmlSubAccount.SetAttribute("Number", "6100")
         xmlSubAccount.SetAttribute("Name", "Cost Of Goods Sold")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1146,13 +1145,13 @@ Public Class SetupForm
         xmlAccount.AppendChild(xmlSubAccount)
 
         ' expenses 
-        xmlAccount = xmlString.CreateElement("A" & "8000")
+        xmlAccount = xmlDoc.CreateElement("A" & "8000")
         xmlAccount.SetAttribute("Number", "8000")
         xmlAccount.SetAttribute("Name", "EXPENSES")
         xmlAccount.SetAttribute("Attributes", "R")
-        xmlString.DocumentElement.AppendChild(xmlAccount)
+        xmlDoc.DocumentElement.AppendChild(xmlAccount)
 
-        xmlSubAccount = xmlString.CreateElement("A" & "8100")
+        xmlSubAccount = xmlDoc.CreateElement("A" & "8100")
         xmlSubAccount.SetAttribute("Number", "8100")
         xmlSubAccount.SetAttribute("Name", "Expenses")
         xmlSubAccount.SetAttribute("Attributes", "R")
@@ -1163,9 +1162,9 @@ Public Class SetupForm
         Try
             ' The new chart holds categories 1000 to 8000 with one or more headers each. Header
             ' 2200 is where SaveCompanyInfo inserts tax accounts 2201 to 2203.
-            xmlString.Save(path & "ChartOfAccount.dat")
-        Catch ignore As Exception
-            MessageBox.Show(ignore.Message)
+            xmlDoc.Save(path & "ChartOfAccount.dat")
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Environment.Exit(0)
         End Try
 
@@ -1303,8 +1302,8 @@ Public Class SetupForm
 
         Try
             dSet.WriteXmlSchema(path & "CompanyData.dat")
-        Catch ignore As Exception
-            MessageBox.Show(ignore.Message)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Environment.Exit(0)
         End Try
 
@@ -1383,8 +1382,8 @@ Public Class SetupForm
 
         Try
             dSet.WriteXmlSchema(path & "Tasks.dat")
-        Catch ignore As Exception
-            MessageBox.Show(ignore.Message)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Environment.Exit(0)
         End Try
     End Sub
@@ -1407,8 +1406,8 @@ Public Class SetupForm
             tCat2 = Nothing
             tConn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path & "Transaction.dat;")
             tCat.ActiveConnection = tConn
-        Catch ignore As Exception
-            MessageBox.Show(ignore.Message)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Environment.Exit(0)
         End Try
 
@@ -1458,8 +1457,8 @@ Public Class SetupForm
         Try
             tCat.Tables.Append(tTbl)
             tCat.Tables.Refresh()
-        Catch ignore As Exception
-            MessageBox.Show(ignore.Message)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Environment.Exit(0)
         End Try
 
@@ -1485,8 +1484,8 @@ Public Class SetupForm
             tCat2 = Nothing
             tConn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path & "AuditTrail.dat;")
             tCat.ActiveConnection = tConn
-        Catch ignore As Exception
-            MessageBox.Show(ignore.Message)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Environment.Exit(0)
         End Try
 
@@ -1529,8 +1528,8 @@ Public Class SetupForm
         Try
             tCat.Tables.Append(tTbl)
             tCat.Tables.Refresh()
-        Catch ignore As Exception
-            MessageBox.Show(ignore.Message)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Environment.Exit(0)
         End Try
 
@@ -1545,7 +1544,7 @@ Public Class SetupForm
         ModifiedFlag = True
     End Sub
 
-    Private Sub DateTimePicker1CloseUp_CheckBox1CheckedChanged_RadioButtonCheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.CloseUp, CheckBox1.Click
+    Private Sub DateTimePicker1CloseUp_CheckBox1Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.CloseUp, CheckBox1.Click
         ModifiedFlag = True
     End Sub
 

@@ -76,7 +76,7 @@ Public Class TAccount
     End Sub
     Private ModifyFlag As Boolean
     Public Sub AppendAccount()
-        Dim Flag As Boolean
+        Dim inserted As Boolean
         ' CDbl throws if the number is not numeric.
         If ModifyFlag = False And CDbl(AccNumber) >= 2201 And CDbl(AccNumber) <= 2203 Then
             ErrorFlag = 8 : Exit Sub
@@ -134,12 +134,12 @@ Public Class TAccount
                         MessageBox.Show(ex.Message)
                         Environment.Exit(0)
                     End Try
-                    Flag = True : Exit For
+                    inserted = True : Exit For
                 End If
             End If
         Next
 
-        If Flag = False Then
+        If inserted = False Then
             Try
                 ParentNode.AppendChild(accNode)
             Catch ex As Exception
@@ -167,7 +167,7 @@ Public Class TAccount
     End Sub
 
     Public Sub ModifyAccount(ByVal SelectedID As String)    'SelectedID means this node is selected from catlog
-        Dim orig, modi, anum As String
+        Dim orig, modi As String
         Dim sElement As Xml.XmlElement
         ' If the old number isn't equal to new number, but new number value is between 2201 and 2203
         sElement = AccountList.GetAccountNode(SelectedID)
@@ -238,7 +238,6 @@ Public Class TAccount
         WriteToDB()
 
         'Update other information when namenumber is changed
-        anum = sElement.Attributes("Number").InnerText
         orig = sElement.Attributes("Number").InnerText & " " & sElement.Attributes("Name").InnerText
         modi = AccNumber & " " & AccName
         If modi <> orig Then
@@ -248,7 +247,7 @@ Public Class TAccount
 
     Public Sub DeleteAccount()
         Dim node As Xml.XmlNode
-        Dim anum, orig As String
+        Dim orig As String
         Dim OrigTxn As DataTable
         node = AccountList.GetAccountNode(AccID)
         ' Accounts marked "R" cannot be deleted.
@@ -280,7 +279,6 @@ Public Class TAccount
 
         WriteToDB()
         'Update other information when namenumber is changed
-        anum = node.Attributes("Number").InnerText
         orig = node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText
         AccountChangeUpdate(orig, "")
 
@@ -309,17 +307,17 @@ Public Class TAccount
     ''' </summary>
     Private Function GetSubTreeLevel(ByVal node As Xml.XmlNode) As Integer
         'This function is used to get the maximum level of subtree of the node
-        Dim front As Integer
+        Dim maxLevel As Integer
         Dim e As Xml.XmlNode
-        front = 1
+        maxLevel = 1
         If node.HasChildNodes Then
             For Each e In node.ChildNodes
-                If front < GetSubTreeLevel(e) + 1 Then
-                    front = GetSubTreeLevel(e) + 1
+                If maxLevel < GetSubTreeLevel(e) + 1 Then
+                    maxLevel = GetSubTreeLevel(e) + 1
                 End If
             Next
         End If
-        GetSubTreeLevel = front
+        GetSubTreeLevel = maxLevel
     End Function
 
 End Class

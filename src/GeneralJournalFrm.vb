@@ -100,7 +100,7 @@ Public Class GeneralJournalFrm
         Dim fdwClipPrecision As Byte
         Dim fdwQuality As Byte
         Dim fdwPitchAndFamily As Byte
-        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=32)> Dim lpszFace As String
+        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=LF_FACESIZE)> Dim lpszFace As String
     End Structure
 
     Private Sub SetHeaderFontStyle()
@@ -341,11 +341,8 @@ Public Class GeneralJournalFrm
         End If
 
         Dim GoToForm As New GoToPageFrm
-        Dim retval As DialogResult
-
-        retval = GoToForm.ShowDialog
         ' Zero or non-numeric input does nothing.
-        If retval = DialogResult.OK And Val(GoToForm.TextBox1.Text) <> 0 Then
+        If GoToForm.ShowDialog() = DialogResult.OK And Val(GoToForm.TextBox1.Text) <> 0 Then
             '*** Added in Saving. Checking if part of the transaction
             ' has been saved.
 
@@ -442,9 +439,7 @@ Public Class GeneralJournalFrm
     End Sub
 
     Public Sub NewPage()
-
-        Dim intEntryNo As Integer = GetNextEntryNo()
-        OpenPage(intEntryNo)
+        OpenPage(GetNextEntryNo())
     End Sub
 
     ''' <summary>
@@ -482,7 +477,7 @@ Public Class GeneralJournalFrm
     End Sub
     ' Save saves the current page only
     Protected Function Save() As DialogResult
-        Dim debitAccount, creditAccount As String
+        Dim debitAmount, creditAmount As String
         Dim ValueChangedFlag As Boolean
         Dim newRowFlag As Boolean
         Dim existingRowFlag As Boolean
@@ -511,12 +506,12 @@ Public Class GeneralJournalFrm
         Dim tempDeletedTrans As New ArrayList
         Dim AuditInsertTrans As New ArrayList
 
-        Dim header As Integer = ListView1.Columns.Count
+        Dim columnCount As Integer = ListView1.Columns.Count
         ' All audit rows are loaded so the next AuditTrailNo can be taken from the last one.
         AuditTrailTable = transDB.GetAuditTrailTable("select * from AuditTrail")
         For i = 0 To ListView1.Headers(0).Transactions.Count - 1
-            debitAccount = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(1).Text)
-            creditAccount = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(2).Text)
+            debitAmount = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(1).Text)
+            creditAmount = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(2).Text)
 
             ' A line with no Tag has never been saved. Saved lines carry their RecordNo as Tag.
             If IsNothing(ListView1.Headers(0).Transactions.Item(i).Tag) Then    'Check if the row in the listview has been saved
@@ -527,18 +522,18 @@ Public Class GeneralJournalFrm
                 modifiedRow("TDate") = "#" + Format(IncomingDateTimePicker.Value, "yyyy/MM/dd") + "#"
                 modifiedRow("TransNo") = transNo
                 modifiedRow("Account") = Trim(ListView1.Headers(0).Transactions.Item(i).text)
-                modifiedRow("TMemo") = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(header - 1).Text)
+                modifiedRow("TMemo") = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(columnCount - 1).Text)
                 modifiedRow("HeaderNumber") = ""
                 modifiedRow("PagePosition") = "F" & ListView1.Headers(0).Transactions.Item(i).index
                 ' An empty amount is stored as DBNull, not zero, and OpenPage shows it blank
                 ' again.
-                If debitAccount <> "" Then
-                    modifiedRow("Debit") = CDbl(CDec(debitAccount))
+                If debitAmount <> "" Then
+                    modifiedRow("Debit") = CDbl(CDec(debitAmount))
                 Else
                     modifiedRow("Debit") = DBNull.Value
                 End If
-                If creditAccount <> "" Then
-                    modifiedRow("Credit") = CDbl(CDec(creditAccount))
+                If creditAmount <> "" Then
+                    modifiedRow("Credit") = CDbl(CDec(creditAmount))
                 Else
                     modifiedRow("Credit") = DBNull.Value
                 End If
@@ -552,7 +547,7 @@ Public Class GeneralJournalFrm
                 ' Colour is the only marker of a system-created line on the list item. OpenPage
                 ' paints those lines with the tax colours, and any fore colour other than
                 ' WindowText is stored back as SystemCreated.
-                strColor = CType(ListView1.Headers(0).Transactions.Item(i).forecolor, Object).ToString
+                strColor = ListView1.Headers(0).Transactions.Item(i).forecolor.ToString
                 If strColor <> SystemColors.WindowText.ToString Then
                     modifiedRow("SystemCreated") = True
                 End If
@@ -566,7 +561,7 @@ Public Class GeneralJournalFrm
             Else '*** The row does exists in the listview and entry has been saved use the RecordNo
                 Dim rowResults() As DataRow
                 rowResults = dtable.Select("TransNo = " + CStr(CurrentPage) + _
-                " and RecordNo= " + CType(ListView1.Headers(0).Transactions.Item(i).Tag, Object).ToString)
+                " and RecordNo= " + ListView1.Headers(0).Transactions.Item(i).Tag.ToString)
                 ' A tagged line whose RecordNo is not in the loaded entry ends the process before
                 ' anything is written.
                 If rowResults.Length = 0 Then
@@ -579,31 +574,31 @@ Public Class GeneralJournalFrm
 
                 ' A blank or zero amount on screen counts as zero, so a stored zero left blank is
                 ' not a change. Any other difference is.
-                If Val(creditAccount) = 0 Then  'No Value entered
+                If Val(creditAmount) = 0 Then  'No Value entered
                     If Val(modifiedRow("Credit").ToString) <> 0 Then
                         '*** Flags Change
                         ValueChangedFlag = True
                     End If
                 Else
-                    If Val(modifiedRow("Credit").ToString) <> CDec(creditAccount) Then
+                    If Val(modifiedRow("Credit").ToString) <> CDec(creditAmount) Then
                         '*** Flags Change
                         ValueChangedFlag = True
                     End If
                 End If
 
-                If Val(debitAccount) = 0 Then
+                If Val(debitAmount) = 0 Then
                     If Val(modifiedRow("Debit").ToString) <> 0 Then
                         ValueChangedFlag = True
                     End If
                 Else
-                    If Val(modifiedRow("Debit").ToString) <> CDec(debitAccount) Then
+                    If Val(modifiedRow("Debit").ToString) <> CDec(debitAmount) Then
                         '*** Flags Change
                         ValueChangedFlag = True
                     End If
                 End If
 
                 If (modifiedRow("Account") <> Trim(ListView1.Headers(0).Transactions.Item(i).text)) Or _
-                  (modifiedRow("TMemo") <> Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(header - 1).Text)) Then
+                  (modifiedRow("TMemo") <> Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(columnCount - 1).Text)) Then
                     '*** Flags Change
                     ValueChangedFlag = True
                 End If
@@ -631,15 +626,15 @@ Public Class GeneralJournalFrm
                 modifiedRow("TDate") = "#" + Format(IncomingDateTimePicker.Value, "yyyy/MM/dd") + "#"
                 modifiedRow("Account") = Trim(ListView1.Headers(0).Transactions.Item(i).text)
                 modifiedRow("TransNo") = transNo
-                modifiedRow("TMemo") = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(header - 1).Text)
+                modifiedRow("TMemo") = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(columnCount - 1).Text)
                 modifiedRow("Modified") = True
-                If debitAccount <> "" Then
-                    modifiedRow("Debit") = CDbl(CDec(debitAccount))
+                If debitAmount <> "" Then
+                    modifiedRow("Debit") = CDbl(CDec(debitAmount))
                 Else
                     modifiedRow("Debit") = DBNull.Value
                 End If
-                If creditAccount <> "" Then
-                    modifiedRow("Credit") = CDbl(CDec(creditAccount))
+                If creditAmount <> "" Then
+                    modifiedRow("Credit") = CDbl(CDec(creditAmount))
                 Else
                     modifiedRow("Credit") = DBNull.Value
                 End If
@@ -657,7 +652,7 @@ Public Class GeneralJournalFrm
             BRow("Account") = Trim(ListView1.Headers(0).Transactions.Item(i).text)
             BRow("TDate") = "#" + Format(IncomingDateTimePicker.Value, "yyyy/MM/dd") + "#"
             BRow("TransNo") = transNo
-            BRow("TMemo") = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(header - 1).Text)
+            BRow("TMemo") = Trim(ListView1.Headers(0).Transactions.Item(i).SubItems.Item(columnCount - 1).Text)
             BRow("EntryWindow") = ObjectType
             BRow("Debit") = modifiedRow("Debit")
             BRow("Credit") = modifiedRow("Credit")
@@ -712,24 +707,24 @@ Public Class GeneralJournalFrm
             If AuditInsertTrans.Count = 0 Then
                 deletedStatus = "Yes"
             End If
-            Dim ai As Integer
+            Dim auditTrailNo As Integer
             If AuditTrailTable.Rows.Count > 0 Then
-                ai = AuditTrailTable.Rows(AuditTrailTable.Rows.Count - 1).Item("AuditTrailNo") + 1
+                auditTrailNo = AuditTrailTable.Rows(AuditTrailTable.Rows.Count - 1).Item("AuditTrailNo") + 1
             Else
-                ai = 1
+                auditTrailNo = 1
             End If
 
             ' Before-images are flagged "O" and current lines "C", so the shared AuditTrailNo
             ' pairs the old and new versions of one save.
             For i = 0 To tempDeletedTrans.Count - 1
                 tempDeletedTrans.Item(i)("OriginalFlag") = "O"
-                tempDeletedTrans.Item(i)("AuditTrailNo") = ai
+                tempDeletedTrans.Item(i)("AuditTrailNo") = auditTrailNo
                 If deletedStatus <> "" Then tempDeletedTrans.Item(i)("Deleted") = deletedStatus
                 AuditTrailTable.Rows.Add(CType(tempDeletedTrans.Item(i), DataRow))
             Next
             For i = 0 To AuditInsertTrans.Count - 1
                 AuditInsertTrans.Item(i)("OriginalFlag") = "C"
-                AuditInsertTrans.Item(i)("AuditTrailNo") = ai
+                AuditInsertTrans.Item(i)("AuditTrailNo") = auditTrailNo
                 AuditTrailTable.Rows.Add(CType(AuditInsertTrans.Item(i), DataRow))
             Next
 
@@ -761,8 +756,8 @@ Public Class GeneralJournalFrm
 
     Private Function DataCheck() As Integer
 
-        Dim emptyExpenseAccount As Boolean
-        Dim NoAccountLd As Boolean
+        Dim missingAccount As Boolean
+        Dim missingAmount As Boolean
         UpdateBalance()
         ' The check uses the balance as rounded to two places in Label7, so a difference smaller
         ' than 0.005 passes.
@@ -799,12 +794,12 @@ Public Class GeneralJournalFrm
                         i -= 1
                     Else
                         SharedFunctions.HighLightLine(ListView1, i)
-                        emptyExpenseAccount = True
+                        missingAccount = True
                     End If
 
                 ElseIf (ListView1.GetCell(i, 1) = "") And (ListView1.GetCell(i, 2) = "") Then
                     SharedFunctions.HighLightLine(ListView1, i)
-                    NoAccountLd = True
+                    missingAmount = True
                 End If
             End If
             i += 1
@@ -812,9 +807,9 @@ Public Class GeneralJournalFrm
 
         ' 2 means a line has values but no account. 3 means a line has an account but neither
         ' debit nor credit.
-        If emptyExpenseAccount Then
+        If missingAccount Then
             Return 2
-        ElseIf NoAccountLd Then
+        ElseIf missingAmount Then
             Return 3
         Else
             Return 0
@@ -836,9 +831,7 @@ Public Class GeneralJournalFrm
     End Sub
     Public Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         ListView1.Focus()
-        Dim result As DialogResult
-        result = Me.Save
-        If result = DialogResult.OK Then
+        If Me.Save() = DialogResult.OK Then
             NewPage()
         End If
     End Sub
@@ -915,19 +908,19 @@ Public Class GeneralJournalFrm
 
         ' MainFrmCloseEvent is read before the prompt and put back afterwards, so anything the
         ' prompt or a save does to it is undone.
-        Dim tempFlag As Boolean = MainFrm.getSingletonObject.MainFrmCloseEvent
+        Dim mainFrmClosing As Boolean = MainFrm.getSingletonObject.MainFrmCloseEvent
         Dim returnValue As DialogResult
 
         returnValue = GeneralJournalLeaveConfirm()
 
-        MainFrm.getSingletonObject.MainFrmCloseEvent = tempFlag
+        MainFrm.getSingletonObject.MainFrmCloseEvent = mainFrmClosing
         ' The form is hidden rather than closed, so the singleton can be shown again. None from
         ' the prompt keeps it open. When this close was started by closing the main form, the main
         ' form is closed after hiding.
         If returnValue = DialogResult.None Then
             e.Cancel = True
         ElseIf returnValue = DialogResult.OK Then
-            If tempFlag Then
+            If mainFrmClosing Then
                 Me.Visible = False
                 DialogResult = DialogResult.None
                 e.Cancel = True
@@ -953,9 +946,8 @@ Public Class GeneralJournalFrm
     End Sub
 
     Public Sub DeleteTransaction()
-        Dim MsgBoxResult As DialogResult = MessageBox.Show("Are you sure you want to delete this transaction?", _
-                            "Delete Transaction", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If MsgBoxResult <> DialogResult.Yes Then
+        If MessageBox.Show("Are you sure you want to delete this transaction?", _
+                            "Delete Transaction", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then
             Return
         End If
 
@@ -966,8 +958,7 @@ Public Class GeneralJournalFrm
         ListView1.EndUpdate()
 
 
-        Dim result As DialogResult = Me.Save()
-        If result = DialogResult.OK Then
+        If Me.Save() = DialogResult.OK Then
             NewPage()
         End If
 

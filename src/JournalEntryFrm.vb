@@ -458,8 +458,7 @@ Public Class JournalEntryFrm
     End Sub
 
     Public Sub NewPage()
-        Dim PageNo As Integer = GetNextEntryNo()
-        OpenPage(CStr(PageNo))
+        OpenPage(CStr(GetNextEntryNo()))
     End Sub
 
     ''' <summary>
@@ -527,10 +526,10 @@ Public Class JournalEntryFrm
 
     Protected Function Save() As DialogResult
         Dim temp As String
-        Dim TextInDatabase As Boolean
+        Dim newRowFlag As Boolean
 
-        Dim NewTransRecord As Boolean
-        Dim TotalAmount As Object
+        Dim existingRowFlag As Boolean
+        Dim ColumnCount As Object
         Dim datacheckNumber, pageNo As Integer
         Dim NewRow, AuditDtbRow As DataRow
         Dim TransModifiedFlag As Boolean
@@ -593,20 +592,20 @@ Public Class JournalEntryFrm
                         NewRow("Credit") = CDbl(CDec(temp))
                     End If
 
-                    ' TextInDatabase is set when a new line comes before any stored line.
-                    ' NewTransRecord is set when a stored line comes first. Once both kinds of
+                    ' newRowFlag is set when a new line comes before any stored line.
+                    ' existingRowFlag is set when a stored line comes first. Once both kinds of
                     ' line are on the page, the entry counts as modified. A page made only of new
                     ' lines leaves TransModifiedFlag false, so a brand-new entry writes no audit
                     ' trail rows.
-                    If NewTransRecord Then
+                    If existingRowFlag Then
                         TransModifiedFlag = True
                     Else
-                        TextInDatabase = True
+                        newRowFlag = True
                     End If
                 Else
-                    Dim SubItems() As DataRow = dtable.Select("TransNo = " & CurrentPage & " and RecordNo= " & ListView2.Headers(j).Transactions(i).Tag.Substring(1))
+                    Dim rowResults() As DataRow = dtable.Select("TransNo = " & CurrentPage & " and RecordNo= " & ListView2.Headers(j).Transactions(i).Tag.Substring(1))
 
-                    If SubItems.Length = 0 Then
+                    If rowResults.Length = 0 Then
                         MessageBox.Show("Data error. Please restart the application.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         ' Nothing has been written to the database at this point, because the
                         ' updates only happen at the end of Save. Exiting here therefore stores
@@ -614,7 +613,7 @@ Public Class JournalEntryFrm
                         Environment.Exit(0)
                     End If
 
-                    NewRow = SubItems(0)
+                    NewRow = rowResults(0)
                     If ObjectType = "I" Then
                         If NewRow.Item("Debit") <> CDbl(CDec(temp)) Then
                             TransModifiedFlag = True
@@ -659,10 +658,10 @@ Public Class JournalEntryFrm
                     ElseIf ObjectType = "O" Or ObjectType = "A" Then
                         NewRow.Item("Credit") = CDbl(CDec(temp))
                     End If
-                    If TextInDatabase Then
+                    If newRowFlag Then
                         TransModifiedFlag = True
                     Else
-                        NewTransRecord = True
+                        existingRowFlag = True
                     End If
                 End If
 
@@ -683,29 +682,29 @@ Public Class JournalEntryFrm
         For j = 0 To ListView2.DeletedTransactions.Count - 1
             If Not IsNothing(ListView2.DeletedTransactions(j).Tag) Then
 
-                Dim SubItems() As DataRow = dtable.Select("TransNo = " & CurrentPage & "and RecordNo= " & ListView2.DeletedTransactions(j).Tag.Substring(1))
-                If SubItems.Length = 0 Then
+                Dim rowResults() As DataRow = dtable.Select("TransNo = " & CurrentPage & "and RecordNo= " & ListView2.DeletedTransactions(j).Tag.Substring(1))
+                If rowResults.Length = 0 Then
                     MessageBox.Show("Data error. Please restart the application.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Environment.Exit(0)
                 End If
                 TransModifiedFlag = True
                 AuditDtbRow = AuditTrailTable.NewRow
-                AuditDtbRow("Account") = SubItems(0)("Account")
-                AuditDtbRow("TDate") = SubItems(0)("TDate").ToShortDateString
+                AuditDtbRow("Account") = rowResults(0)("Account")
+                AuditDtbRow("TDate") = rowResults(0)("TDate").ToShortDateString
                 AuditDtbRow("TransNo") = pageNo
-                AuditDtbRow("TMemo") = SubItems(0)("TMemo")
+                AuditDtbRow("TMemo") = rowResults(0)("TMemo")
                 AuditDtbRow("EntryWindow") = ObjectType
-                AuditDtbRow("Debit") = SubItems(0)("Debit")
-                AuditDtbRow("Credit") = SubItems(0)("Credit")
+                AuditDtbRow("Debit") = rowResults(0)("Debit")
+                AuditDtbRow("Credit") = rowResults(0)("Credit")
                 TransactionList.Add(AuditDtbRow)
-                SubItems(0).Delete()
+                rowResults(0).Delete()
             End If
         Next
 
 
-        ' This is the index of the last column, which is the memo. With the three columns from
+        ' ColumnCount - 1 is the index of the last column, which is the memo. With the three columns from
         ' InitializeForm it is 3 - 1 = 2, the same SubItems(2) the upper grid uses.
-        TotalAmount = ListView1.Columns.Count
+        ColumnCount = ListView1.Columns.Count
         For j = 1 To ListView1.Headers.Count - 1
             For i = 0 To ListView1.Headers(j).Transactions.Count - 1
                 temp = Trim(ListView1.Headers(j).Transactions(i).SubItems(1).Text)
@@ -719,7 +718,7 @@ Public Class JournalEntryFrm
                     NewRow.Item("TDate") = "#" & Format(IncomingDateTimePicker.Value, "yyyy/MM/dd") & "#"
                     NewRow("TransNo") = pageNo
                     NewRow("Account") = Trim(ListView1.Headers(j).Transactions(i).text)
-                    NewRow("TMemo") = Trim(ListView1.Headers(j).Transactions(i).SubItems(TotalAmount - 1).Text)
+                    NewRow("TMemo") = Trim(ListView1.Headers(j).Transactions(i).SubItems(ColumnCount - 1).Text)
                     NewRow("HeaderNumber") = Trim(ListView1.Headers(j).HeaderNumber)
                     NewRow("PagePosition") = "S" & ListView1.Headers(j).Transactions(i).Index
                     NewRow("EntryWindow") = ObjectType
@@ -733,19 +732,19 @@ Public Class JournalEntryFrm
                         NewRow("Debit") = CDbl(CDec(temp))
                     End If
 
-                    If NewTransRecord Then
+                    If existingRowFlag Then
                         TransModifiedFlag = True
                     Else
-                        TextInDatabase = True
+                        newRowFlag = True
                     End If
                 Else
-                    Dim SubItems() As DataRow = dtable.Select("TransNo = " & CurrentPage & " and RecordNo= " & ListView1.Headers(j).Transactions(i).Tag.Substring(1))
-                    If SubItems.Length = 0 Then
+                    Dim rowResults() As DataRow = dtable.Select("TransNo = " & CurrentPage & " and RecordNo= " & ListView1.Headers(j).Transactions(i).Tag.Substring(1))
+                    If rowResults.Length = 0 Then
                         MessageBox.Show("Data error. Please restart the application.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Environment.Exit(0)
                     End If
 
-                    NewRow = SubItems(0)
+                    NewRow = rowResults(0)
                     If ObjectType = "I" Then
                         If NewRow.Item("Credit") <> CDbl(CDec(temp)) Then
                             TransModifiedFlag = True
@@ -756,7 +755,7 @@ Public Class JournalEntryFrm
                         End If
                     End If
                     If NewRow.Item("Account") <> (Trim(ListView1.Headers(j).Transactions(i).text)) Or _
-                       NewRow.Item("TMemo") <> Trim(ListView1.Headers(j).Transactions(i).SubItems(TotalAmount - 1).Text) Then
+                       NewRow.Item("TMemo") <> Trim(ListView1.Headers(j).Transactions(i).SubItems(ColumnCount - 1).Text) Then
                         TransModifiedFlag = True
                     End If
                     If CurrentDate <> Format(IncomingDateTimePicker.Value, "yyyy/MM/dd") Then
@@ -776,7 +775,7 @@ Public Class JournalEntryFrm
                     NewRow("TDate") = "#" & Format(IncomingDateTimePicker.Value, "yyyy/MM/dd") & "#"
                     NewRow("Account") = Trim(ListView1.Headers(j).Transactions(i).text)
                     NewRow("TransNo") = pageNo
-                    NewRow("TMemo") = Trim(ListView1.Headers(j).Transactions(i).SubItems(TotalAmount - 1).Text)
+                    NewRow("TMemo") = Trim(ListView1.Headers(j).Transactions(i).SubItems(ColumnCount - 1).Text)
                     NewRow("Modified") = True
                     NewRow("PagePosition") = "S" & ListView1.Headers(j).Transactions(i).Index
                     NewRow("EntryWindow") = ObjectType
@@ -786,10 +785,10 @@ Public Class JournalEntryFrm
                     ElseIf ObjectType = "O" Or ObjectType = "A" Then
                         NewRow.Item("Debit") = CDbl(CDec(temp))
                     End If
-                    If TextInDatabase Then
+                    If newRowFlag Then
                         TransModifiedFlag = True
                     Else
-                        NewTransRecord = True
+                        existingRowFlag = True
 
                     End If
 
@@ -800,7 +799,7 @@ Public Class JournalEntryFrm
                 AuditDtbRow("Account") = Trim(ListView1.Headers(j).Transactions(i).text)
                 AuditDtbRow("TDate") = "#" & Format(IncomingDateTimePicker.Value, "yyyy/MM/dd") & "#"
                 AuditDtbRow("TransNo") = pageNo
-                AuditDtbRow("TMemo") = Trim(ListView1.Headers(j).Transactions(i).SubItems(TotalAmount - 1).Text)
+                AuditDtbRow("TMemo") = Trim(ListView1.Headers(j).Transactions(i).SubItems(ColumnCount - 1).Text)
                 AuditDtbRow("EntryWindow") = ObjectType
                 AuditDtbRow("Debit") = NewRow("Debit")
                 AuditDtbRow("Credit") = NewRow("Credit")
@@ -811,23 +810,23 @@ Public Class JournalEntryFrm
 
         For j = 0 To ListView1.DeletedTransactions.Count - 1
             If Not IsNothing(ListView1.DeletedTransactions(j).Tag) Then
-                Dim SubItems() As DataRow = dtable.Select("TransNo = " & CurrentPage & "and RecordNo= " & ListView1.DeletedTransactions(j).Tag.Substring(1))
+                Dim rowResults() As DataRow = dtable.Select("TransNo = " & CurrentPage & "and RecordNo= " & ListView1.DeletedTransactions(j).Tag.Substring(1))
 
-                If SubItems.Length = 0 Then
+                If rowResults.Length = 0 Then
                     MessageBox.Show("Data error. Please restart the application.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Environment.Exit(0)
                 End If
                 TransModifiedFlag = True
                 AuditDtbRow = AuditTrailTable.NewRow
-                AuditDtbRow("Account") = SubItems(0)("Account")
-                AuditDtbRow("TDate") = SubItems(0)("TDate").ToShortDateString
+                AuditDtbRow("Account") = rowResults(0)("Account")
+                AuditDtbRow("TDate") = rowResults(0)("TDate").ToShortDateString
                 AuditDtbRow("TransNo") = pageNo
-                AuditDtbRow("TMemo") = SubItems(0)("TMemo")
+                AuditDtbRow("TMemo") = rowResults(0)("TMemo")
                 AuditDtbRow("EntryWindow") = ObjectType
-                AuditDtbRow("Debit") = SubItems(0)("Debit")
-                AuditDtbRow("Credit") = SubItems(0)("Credit")
+                AuditDtbRow("Debit") = rowResults(0)("Debit")
+                AuditDtbRow("Credit") = rowResults(0)("Credit")
                 TransactionList.Add(AuditDtbRow)
-                SubItems(0).Delete()
+                rowResults(0).Delete()
             End If
         Next
 
@@ -896,7 +895,7 @@ Public Class JournalEntryFrm
         ListView2.BeginUpdate()
         Dim i As Integer
         Dim j As Integer
-        Dim countflag1, countflag2 As Boolean
+        Dim missingAccount, missingAmount As Boolean
         While i <= ListView2.Items.Count - 1
             ' Rows tagged H, C or N are not entry lines and are skipped. Untagged rows are new
             ' lines, and rows with any other tag are stored lines.
@@ -912,11 +911,11 @@ Public Class JournalEntryFrm
                         i = i - 1
                     Else
                         SharedFunctions.HighLightLine(ListView2, i)
-                        countflag1 = True
+                        missingAccount = True
                     End If
                 ElseIf ListView2.GetCell(i, 1) = "" Then
                     SharedFunctions.HighLightLine(ListView2, i)
-                    countflag2 = True
+                    missingAmount = True
 
                 End If
             End If
@@ -935,11 +934,11 @@ Public Class JournalEntryFrm
                         j = j - 1
                     Else
                         SharedFunctions.HighLightLine(ListView1, j)
-                        countflag1 = True
+                        missingAccount = True
                     End If
                 ElseIf ListView1.GetCell(j, 1) = "" Then
                     SharedFunctions.HighLightLine(ListView1, j)
-                    countflag2 = True
+                    missingAmount = True
                 End If
             End If
             j = j + 1
@@ -951,9 +950,9 @@ Public Class JournalEntryFrm
 
         ' Missing accounts (2) are reported ahead of missing amounts (3). Both loops run to the
         ' end first, so every bad line in both grids is highlighted at once.
-        If countflag1 Then
+        If missingAccount Then
             Return 2
-        ElseIf countflag2 Then
+        ElseIf missingAmount Then
             Return 3
         Else
             Return 0
@@ -1017,13 +1016,13 @@ Public Class JournalEntryFrm
             If MainFrm.getSingletonObject.WindowState = FormWindowState.Minimized Then
                 MainFrm.getSingletonObject.WindowState = FormWindowState.Normal
             End If
-            Dim e As DialogResult
-            e = MessageBox.Show("Do you want to save your changes?", Text, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+            Dim Result As DialogResult
+            Result = MessageBox.Show("Do you want to save your changes?", Text, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
 
-            If e = DialogResult.Cancel Then
+            If Result = DialogResult.Cancel Then
                 DialogResult = DialogResult.None
                 Return DialogResult.None
-            ElseIf e = DialogResult.Yes Then
+            ElseIf Result = DialogResult.Yes Then
                 ListView1.Focus()
                 ListView2.Focus()
                 If Save() = DialogResult.OK Then
@@ -1073,15 +1072,15 @@ Public Class JournalEntryFrm
             LastSize = Size
         End If
 
-        Dim c As Boolean = MainFrm.getSingletonObject.MainFrmCloseEvent
+        Dim mainFrmClosing As Boolean = MainFrm.getSingletonObject.MainFrmCloseEvent
         ' The close flag is read before the prompt and written back after it. Whatever the prompt
         ' and Save do in between, the decision below works from the value held when closing began.
         Dim result As DialogResult = JournalEntryLeaveConfirm()
-        MainFrm.getSingletonObject.MainFrmCloseEvent = c
+        MainFrm.getSingletonObject.MainFrmCloseEvent = mainFrmClosing
         If result = DialogResult.None Then
             e.Cancel = True
         ElseIf result = DialogResult.OK Then
-            If c Then
+            If mainFrmClosing Then
                 Me.Visible = False
                 DialogResult = DialogResult.None
                 e.Cancel = True

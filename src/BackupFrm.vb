@@ -26,8 +26,7 @@ Public Class BackupFrm
         Dim objFolder As New FolderBrowserDialog
 
         objFolder.SelectedPath = TextBox2.Text.Trim
-        Dim result As Integer = objFolder.ShowDialog()
-        If result = DialogResult.OK Then
+        If objFolder.ShowDialog() = DialogResult.OK Then
             TextBox2.Text = objFolder.SelectedPath
         End If
     End Sub
@@ -52,33 +51,33 @@ Public Class BackupFrm
                                                         TextBox1.Text.Trim & "' already exists. Do you want to replace it?", _
                     "Backup", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
                     If dia = DialogResult.Yes Then
-                        Dim strTmp As String
-                        strTmp = SharedFunctions.DatabasePath
+                        Dim companyFolder As String
+                        companyFolder = SharedFunctions.DatabasePath
                         ' Each cut drops the last segment after a backslash, or a slash as Mono's
                         ' file dialog hands them, so two cuts go two levels up. For example,
                         ' "C:\A\B\C\x" gives "C:\A\B".
-                        strTmp = strTmp.Substring(0, strTmp.LastIndexOfAny("\/".ToCharArray()))
-                        strTmp = strTmp.Substring(0, strTmp.LastIndexOfAny("\/".ToCharArray()))
+                        companyFolder = companyFolder.Substring(0, companyFolder.LastIndexOfAny("\/".ToCharArray()))
+                        companyFolder = companyFolder.Substring(0, companyFolder.LastIndexOfAny("\/".ToCharArray()))
 
                         ' Zipping runs on the UI thread, so the main form shows a wait cursor
                         ' until zipFiles returns.
                         MainFrm.getSingletonObject.Cursor = Cursors.WaitCursor
 
-                        zipFiles(strTmp, TextBox2.Text.Trim & TextBox1.Text.Trim)
+                        zipFiles(companyFolder, TextBox2.Text.Trim & TextBox1.Text.Trim)
                         MainFrm.getSingletonObject.Cursor = Cursors.Default
                         Me.DialogResult = System.Windows.Forms.DialogResult.OK
                     Else
                         Me.DialogResult = System.Windows.Forms.DialogResult.None
                     End If
                 Else
-                    Dim strTmp As String
-                    strTmp = SharedFunctions.DatabasePath
-                    strTmp = strTmp.Substring(0, strTmp.LastIndexOfAny("\/".ToCharArray()))
-                    strTmp = strTmp.Substring(0, strTmp.LastIndexOfAny("\/".ToCharArray()))
+                    Dim companyFolder As String
+                    companyFolder = SharedFunctions.DatabasePath
+                    companyFolder = companyFolder.Substring(0, companyFolder.LastIndexOfAny("\/".ToCharArray()))
+                    companyFolder = companyFolder.Substring(0, companyFolder.LastIndexOfAny("\/".ToCharArray()))
 
                     MainFrm.getSingletonObject.Cursor = Cursors.WaitCursor
 
-                    zipFiles(strTmp, TextBox2.Text.Trim & TextBox1.Text.Trim)
+                    zipFiles(companyFolder, TextBox2.Text.Trim & TextBox1.Text.Trim)
                     MainFrm.getSingletonObject.Cursor = Cursors.Default
                     Me.DialogResult = System.Windows.Forms.DialogResult.OK
                 End If
@@ -227,20 +226,20 @@ Public Class BackupFrm
             tmpEntry = myStreamRead.GetNextEntry()
             While Not tmpEntry Is Nothing
                 ' Every entry is checked before anything is written for it.
-                EnsureEntryInsideFolder(strDestFolder, tmpEntry.Name.ToString)
-                If tmpEntry.IsDirectory And Not File.Exists(strDestFolder & tmpEntry.Name.ToString) Then
-                    Directory.CreateDirectory(strDestFolder & tmpEntry.Name.ToString.TrimEnd("\"c))
+                EnsureEntryInsideFolder(strDestFolder, tmpEntry.Name)
+                If tmpEntry.IsDirectory And Not File.Exists(strDestFolder & tmpEntry.Name) Then
+                    Directory.CreateDirectory(strDestFolder & tmpEntry.Name.TrimEnd("\"c))
                 Else
                     ' Names separated by backslashes or, as Mono writes them, slashes get their
                     ' parent folder created here. An index of 0 or -1 means there is no folder part.
-                    Dim testint As Object = tmpEntry.Name.ToString.LastIndexOfAny(New Char() {"\"c, "/"c})
-                    If testint > 0 Then
-                        path = tmpEntry.Name.ToString.Substring(0, testint)
+                    Dim separatorIndex As Object = tmpEntry.Name.LastIndexOfAny(New Char() {"\"c, "/"c})
+                    If separatorIndex > 0 Then
+                        path = tmpEntry.Name.Substring(0, separatorIndex)
                         If Not Directory.Exists(strDestFolder & path & "\") Then
                             Directory.CreateDirectory(strDestFolder & path)
                         End If
                     End If
-                    tmpStream = File.Create(strDestFolder & tmpEntry.Name.ToString)
+                    tmpStream = File.Create(strDestFolder & tmpEntry.Name)
                     Writer = New BinaryWriter(tmpStream)
                     Dim size As Integer = CInt(tmpEntry.Size)
                     ' Zero-size entries become empty files without reading the stream.
@@ -311,20 +310,20 @@ Public Class BackupFrm
             Return "Null"
         End If
 
-        Dim strTmp As String
-        strTmp = CheckCopyBackupFile(softwareDirectory)
+        Dim copyResult As String
+        copyResult = CheckCopyBackupFile(softwareDirectory)
 
         parentform.Cursor = Cursors.Default
 
         ' "1" means the user declined to overwrite and "2" means the backup is invalid. The
         ' Integer results arrive as strings under Option Strict Off.
-        Select Case strTmp
+        Select Case copyResult
             Case "2"
                 Return "Null"
             Case "1"
                 Return "Null"
             Case Else
-                Return strTmp
+                Return copyResult
         End Select
     End Function
 
@@ -340,7 +339,7 @@ Public Class BackupFrm
                 MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return 2
         End If
-        strFolder = dirStrings(0).ToString
+        strFolder = dirStrings(0)
         Dim LoadName As Object = strFolder.Substring(strFolder.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
 
         ' The first .eac file found directly in that folder is the one returned.

@@ -41,7 +41,7 @@ Public Class CalculatorForm
     ''' "-", "*", "/", or "" for none), and result holds the running total it applies to.
     ''' </summary>
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
-        Dim SW As Double        ' a temporary variable that holds the new value
+        Dim newValue As Double
         Dim w As Integer
         If e.KeyChar = ChrW(Keys.Escape) Then
             ' handle the ESC key
@@ -63,19 +63,19 @@ Public Class CalculatorForm
             ' handle the math operator keys
         ElseIf (e.KeyChar = "=" Or e.KeyChar = ChrW(Keys.Enter)) And TextBox1.Text <> "" Then
             If LastOperator = "+" Then
-                SW = result + CDbl(TextBox1.Text)
+                newValue = result + CDbl(TextBox1.Text)
             ElseIf LastOperator = "-" Then
-                SW = result - CDbl(TextBox1.Text)
+                newValue = result - CDbl(TextBox1.Text)
             ElseIf LastOperator = "*" Then
-                SW = result * CDbl(TextBox1.Text)
+                newValue = result * CDbl(TextBox1.Text)
             ElseIf LastOperator = "/" Then
                 ' Dividing a nonzero value by zero gives an infinite Double rather than an
                 ' exception, and the range check below then shows the warning.
-                SW = result / CDbl(TextBox1.Text)
+                newValue = result / CDbl(TextBox1.Text)
             End If
-            ' With no pending operator, SW keeps its default of 0 and passes this check, and the
+            ' With no pending operator, newValue keeps its default of 0 and passes this check, and the
             ' tape update below is skipped.
-            If SW >= 10000000000.0# Or SW <= -10000000000.0# Then
+            If newValue >= 10000000000.0# Or newValue <= -10000000000.0# Then
                 ' result out of range
                 MessageBox.Show("The result is out of range!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 ' this statement handles the problem of out of range result.
@@ -103,9 +103,9 @@ Public Class CalculatorForm
                 ' End of the new conversion program code
 
                 ' display both the operand and the result of the operation
-                TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & ChrW(13) & ChrW(10) & "_____________________" & ChrW(13) & ChrW(10) & SW & ChrW(13) & ChrW(10)
+                TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & vbCrLf & "_____________________" & vbCrLf & newValue & vbCrLf
                 ' display the result in the numeric control
-                TextBox1.Text = SW
+                TextBox1.Text = newValue
                 ' select the current number in the numeric control so that it's easily overwritable
                 TextBox1.SelectAll()
             End If
@@ -124,10 +124,10 @@ Public Class CalculatorForm
             ' Only Enter closes the form with OK. "=" keeps it open for further work.
             If e.KeyChar = ChrW(Keys.Enter) Then
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
-                SW = CDbl(TextBox1.Text)
+                newValue = CDbl(TextBox1.Text)
                 ' Nonzero results under 0.0001 in magnitude are returned as 0. This also keeps
                 ' exponent text such as 1E-05 out of the box.
-                If (SW < 0.0001 And SW > 0) Or (SW > -0.0001 And SW < 0) Then
+                If (newValue < 0.0001 And newValue > 0) Or (newValue > -0.0001 And newValue < 0) Then
                     TextBox1.Text = CStr(0)
                 End If
                 Me.Close()
@@ -138,8 +138,8 @@ Public Class CalculatorForm
 
             ' define the calculation results according to the LastOperator
             If TextBox2.Text = "" Then
-                SW = CDbl(TextBox1.Text)
-                If SW >= 10000000000.0# Or SW <= -10000000000.0# Then
+                newValue = CDbl(TextBox1.Text)
+                If newValue >= 10000000000.0# Or newValue <= -10000000000.0# Then
                     ' result out of range
                     MessageBox.Show("The result is out of range!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ' this statement handles the problem of out of range result.
@@ -150,21 +150,21 @@ Public Class CalculatorForm
                 result = CDbl(TextBox1.Text)
                 ' Each operator line is padded with 40 spaces, which a later operand replaces from
                 ' the right.
-                TextBox2.Text = TextBox2.Text & TextBox1.Text & ChrW(13) & ChrW(10) & "/" & Space(40)
+                TextBox2.Text = TextBox2.Text & TextBox1.Text & vbCrLf & "/" & Space(40)
 
             Else
                 ' This is the same evaluation as for "=": the pending operation is applied before
                 ' the new operator replaces it.
                 If LastOperator = "+" Then
-                    SW = result + CDbl(TextBox1.Text)
+                    newValue = result + CDbl(TextBox1.Text)
                 ElseIf LastOperator = "-" Then
-                    SW = result - CDbl(TextBox1.Text)
+                    newValue = result - CDbl(TextBox1.Text)
                 ElseIf LastOperator = "*" Then
-                    SW = result * CDbl(TextBox1.Text)
+                    newValue = result * CDbl(TextBox1.Text)
                 ElseIf LastOperator = "/" Then
-                    SW = result / CDbl(TextBox1.Text)
+                    newValue = result / CDbl(TextBox1.Text)
                 End If
-                If SW >= 10000000000.0# Or SW <= -10000000000.0# Then
+                If newValue >= 10000000000.0# Or newValue <= -10000000000.0# Then
                     ' result out of range
                     MessageBox.Show("The result is out of range!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ' this statement handles the problem of out of range result.
@@ -177,7 +177,7 @@ Public Class CalculatorForm
 
                     ' result must take the new total before TextBox1 is cleared below, because the
                     ' next operand is applied to it.
-                    result = SW
+                    result = newValue
 
                     ' Here is the beginning of the new conversion program code
                     w = 2 * Len(TextBox1.Text)
@@ -189,9 +189,9 @@ Public Class CalculatorForm
                     ' End of the new conversion program code
 
                     ' display both the operand and the operator
-                    TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & ChrW(13) & ChrW(10) & "/" & Space(40)
+                    TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & vbCrLf & "/" & Space(40)
                 Else
-                    TextBox2.Text = TextBox2.Text & ChrW(13) & ChrW(10) & TextBox1.Text & ChrW(13) & ChrW(10) & "/" & Space(40)
+                    TextBox2.Text = TextBox2.Text & vbCrLf & TextBox1.Text & vbCrLf & "/" & Space(40)
                     result = CDbl(TextBox1.Text)
                 End If
             End If
@@ -213,8 +213,8 @@ Public Class CalculatorForm
             If TextBox2.Text = "" Then
                 ' The "*" branch repeats the "/" branch step for step, with only the operator
                 ' symbol changed.
-                SW = CDbl(TextBox1.Text)
-                If SW >= 10000000000.0# Or SW <= -10000000000.0# Then
+                newValue = CDbl(TextBox1.Text)
+                If newValue >= 10000000000.0# Or newValue <= -10000000000.0# Then
                     ' result out of range
                     MessageBox.Show("The result is out of range!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ' this statement handles the problem of out of range result.
@@ -223,19 +223,19 @@ Public Class CalculatorForm
                     Exit Sub
                 End If
                 result = CDbl(TextBox1.Text)
-                TextBox2.Text = TextBox2.Text & TextBox1.Text & ChrW(13) & ChrW(10) & "*" & Space(40)
+                TextBox2.Text = TextBox2.Text & TextBox1.Text & vbCrLf & "*" & Space(40)
 
             Else
                 If LastOperator = "+" Then
-                    SW = result + CDbl(TextBox1.Text)
+                    newValue = result + CDbl(TextBox1.Text)
                 ElseIf LastOperator = "-" Then
-                    SW = result - CDbl(TextBox1.Text)
+                    newValue = result - CDbl(TextBox1.Text)
                 ElseIf LastOperator = "*" Then
-                    SW = result * CDbl(TextBox1.Text)
+                    newValue = result * CDbl(TextBox1.Text)
                 ElseIf LastOperator = "/" Then
-                    SW = result / CDbl(TextBox1.Text)
+                    newValue = result / CDbl(TextBox1.Text)
                 End If
-                If SW >= 10000000000.0# Or SW <= -10000000000.0# Then
+                If newValue >= 10000000000.0# Or newValue <= -10000000000.0# Then
                     ' result out of range
                     MessageBox.Show("The result is out of range!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ' this statement handles the problem of out of range result.
@@ -246,7 +246,7 @@ Public Class CalculatorForm
 
                 If LastOperator <> "" Then
 
-                    result = SW
+                    result = newValue
 
                     ' Here is the beginning of the new conversion program code
                     w = 2 * Len(TextBox1.Text)
@@ -258,9 +258,9 @@ Public Class CalculatorForm
                     ' End of the new conversion program code
 
                     ' display both the operand and the operator
-                    TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & ChrW(13) & ChrW(10) & "*" & Space(40)
+                    TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & vbCrLf & "*" & Space(40)
                 Else
-                    TextBox2.Text = TextBox2.Text & ChrW(13) & ChrW(10) & TextBox1.Text & ChrW(13) & ChrW(10) & "*" & Space(40)
+                    TextBox2.Text = TextBox2.Text & vbCrLf & TextBox1.Text & vbCrLf & "*" & Space(40)
                     result = CDbl(TextBox1.Text)
                 End If
             End If
@@ -279,8 +279,8 @@ Public Class CalculatorForm
             ' define the operator key press
             If TextBox2.Text = "" Then
                 ' The "+" branch repeats the "/" branch, with only the operator symbol changed.
-                SW = CDbl(TextBox1.Text)
-                If SW >= 10000000000.0# Or SW <= -10000000000.0# Then
+                newValue = CDbl(TextBox1.Text)
+                If newValue >= 10000000000.0# Or newValue <= -10000000000.0# Then
                     ' result out of range
                     MessageBox.Show("The result is out of range!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ' this statement handles the problem of out of range result.
@@ -289,19 +289,19 @@ Public Class CalculatorForm
                     Exit Sub
                 End If
                 result = CDbl(TextBox1.Text)
-                TextBox2.Text = TextBox2.Text & TextBox1.Text & ChrW(13) & ChrW(10) & "+" & Space(40)
+                TextBox2.Text = TextBox2.Text & TextBox1.Text & vbCrLf & "+" & Space(40)
 
             Else
                 If LastOperator = "+" Then
-                    SW = result + CDbl(TextBox1.Text)
+                    newValue = result + CDbl(TextBox1.Text)
                 ElseIf LastOperator = "-" Then
-                    SW = result - CDbl(TextBox1.Text)
+                    newValue = result - CDbl(TextBox1.Text)
                 ElseIf LastOperator = "*" Then
-                    SW = result * CDbl(TextBox1.Text)
+                    newValue = result * CDbl(TextBox1.Text)
                 ElseIf LastOperator = "/" Then
-                    SW = result / CDbl(TextBox1.Text)
+                    newValue = result / CDbl(TextBox1.Text)
                 End If
-                If SW >= 10000000000.0# Or SW <= -10000000000.0# Then
+                If newValue >= 10000000000.0# Or newValue <= -10000000000.0# Then
                     ' result out of range
                     MessageBox.Show("The result is out of range!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ' this statement handles the problem of out of range result.
@@ -312,7 +312,7 @@ Public Class CalculatorForm
 
                 If LastOperator <> "" Then
 
-                    result = SW
+                    result = newValue
 
                     ' Here is the beginning of the new conversion program code
                     w = 2 * Len(TextBox1.Text)
@@ -324,9 +324,9 @@ Public Class CalculatorForm
                     ' End of the new conversion program code
 
                     ' display both the operand and the operator
-                    TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & ChrW(13) & ChrW(10) & "+" & Space(40)
+                    TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & vbCrLf & "+" & Space(40)
                 Else
-                    TextBox2.Text = TextBox2.Text & ChrW(13) & ChrW(10) & TextBox1.Text & ChrW(13) & ChrW(10) & "+" & Space(40)
+                    TextBox2.Text = TextBox2.Text & vbCrLf & TextBox1.Text & vbCrLf & "+" & Space(40)
                     result = CDbl(TextBox1.Text)
                 End If
             End If
@@ -343,8 +343,8 @@ Public Class CalculatorForm
 
             ' define the operator key press
             If TextBox2.Text = "" Then
-                SW = CDbl(TextBox1.Text)
-                If SW >= 10000000000.0# Or SW <= -10000000000.0# Then
+                newValue = CDbl(TextBox1.Text)
+                If newValue >= 10000000000.0# Or newValue <= -10000000000.0# Then
                     ' result out of range
                     MessageBox.Show("The result is out of range!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ' this statement handles the problem of out of range result.
@@ -353,19 +353,19 @@ Public Class CalculatorForm
                     Exit Sub
                 End If
                 result = CDbl(TextBox1.Text)
-                TextBox2.Text = TextBox2.Text & TextBox1.Text & ChrW(13) & ChrW(10) & "-" & Space(40)
+                TextBox2.Text = TextBox2.Text & TextBox1.Text & vbCrLf & "-" & Space(40)
 
             Else
                 If LastOperator = "+" Then
-                    SW = result + CDbl(TextBox1.Text)
+                    newValue = result + CDbl(TextBox1.Text)
                 ElseIf LastOperator = "-" Then
-                    SW = result - CDbl(TextBox1.Text)
+                    newValue = result - CDbl(TextBox1.Text)
                 ElseIf LastOperator = "*" Then
-                    SW = result * CDbl(TextBox1.Text)
+                    newValue = result * CDbl(TextBox1.Text)
                 ElseIf LastOperator = "/" Then
-                    SW = result / CDbl(TextBox1.Text)
+                    newValue = result / CDbl(TextBox1.Text)
                 End If
-                If SW >= 10000000000.0# Or SW <= -10000000000.0# Then
+                If newValue >= 10000000000.0# Or newValue <= -10000000000.0# Then
                     ' result out of range
                     MessageBox.Show("The result is out of range!", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     ' this statement handles the problem of out of range result.
@@ -376,7 +376,7 @@ Public Class CalculatorForm
 
                 If LastOperator <> "" Then
 
-                    result = SW
+                    result = newValue
 
                     ' Here is the beginning of the new conversion program code
                     w = 2 * Len(TextBox1.Text)
@@ -388,9 +388,9 @@ Public Class CalculatorForm
                     ' End of the new conversion program code
 
                     ' display both the operand and the operator
-                    TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & ChrW(13) & ChrW(10) & "-" & Space(40)
+                    TextBox2.Text = TextBox2.Text.Substring(0, TextBox2.Text.Length - w) & TextBox1.Text & vbCrLf & "-" & Space(40)
                 Else
-                    TextBox2.Text = TextBox2.Text & ChrW(13) & ChrW(10) & TextBox1.Text & ChrW(13) & ChrW(10) & "-" & Space(40)
+                    TextBox2.Text = TextBox2.Text & vbCrLf & TextBox1.Text & vbCrLf & "-" & Space(40)
                     result = CDbl(TextBox1.Text)
                 End If
             End If

@@ -6,7 +6,7 @@ Public Class TaskSetupFrm
     Private ModifyFlag As Boolean
     Private dtable As DataTable
     Private row As DataRow
-    Private num As Long
+    Private taskNumber As Long
 
     Public Sub New()
         InitializeComponent()
@@ -23,31 +23,31 @@ Public Class TaskSetupFrm
         Label3.Text = "Task #:    " & Date.Today.Year.ToString
         dtable = TAccountList.getSingletonObject().TasksDataset.Tables("TaskTable")
         Dim foundRow As DataRow()
-        Dim x As Integer, y As String
+        Dim x As Integer, candidateNumber As String
         foundRow = dtable.Select("", "Number DESC")
-        num = 1
+        taskNumber = 1
         If foundRow.Length > 0 Then
             ' Task numbers are the four-digit year followed by a four-digit sequence. Substring(4)
             ' takes the sequence, and the next task gets one more than the highest stored number,
             ' e.g. "20240012" gives 13.
-            num = Val(foundRow(0)("Number").substring(4)) + 1
+            taskNumber = Val(foundRow(0)("Number").substring(4)) + 1
         End If
         ' When the sequence would pass 9999, reuse the first free sequence for this year. If none
-        ' is free, num stays 9999 and the duplicate check on save rejects it.
-        If num > 9999 Then
-            num = 9999
+        ' is free, taskNumber stays 9999 and the duplicate check on save rejects it.
+        If taskNumber > 9999 Then
+            taskNumber = 9999
             For x = 1 To 9999
                 ' Adding 10000 and dropping the leading "1" pads to four digits, e.g. 7 gives
                 ' "10007" and then "0007".
-                y = Date.Today.Year.ToString & (10000 + x).ToString.Substring(1)
-                foundRow = dtable.Select("Number = " & y)
+                candidateNumber = Date.Today.Year.ToString & (10000 + x).ToString.Substring(1)
+                foundRow = dtable.Select("Number = " & candidateNumber)
                 If foundRow.Length = 0 Then
-                    num = x
+                    taskNumber = x
                     Exit For
                 End If
             Next
         End If
-        TextBox3.Text = (10000 + num).ToString.Substring(1)
+        TextBox3.Text = (10000 + taskNumber).ToString.Substring(1)
         TextBox1.BringToFront()
         TextBox1.Focus()
     End Sub
@@ -85,36 +85,36 @@ Public Class TaskSetupFrm
             MessageBox.Show("You must enter a Subject.", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ' The dialog closes with Yes only at the end of a successful save, so it stays open
             ' after a failed check.
-            DialogResult = 0
+            DialogResult = DialogResult.None
             Exit Sub
         End If
         If Not CheckTextboxNumber(TextBox3.Text, "I"c, "Task #") Then
-            DialogResult = 0
+            DialogResult = DialogResult.None
             Exit Sub
         End If
         ' An enabled completion picker means Complete is ticked.
         If DateTimePicker3.Enabled AndAlso DateTimePicker3.Value < DateTimePicker2.Value Then
             MessageBox.Show("Completion date cannot be before the Assignment date.", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            DialogResult = 0
+            DialogResult = DialogResult.None
             Exit Sub
         End If
         ' Normalise the entered sequence to four digits before building the number.
         TextBox3.Text = (10000 + Val(TextBox3.Text)).ToString.Substring(1)
         ' A new task's number is today's year plus the padded sequence, e.g. 2024 and 0012 give
         ' 20240012. An edited task keeps its own year, as its label shows.
-        num = (Date.Today.Year.ToString & TextBox3.Text)
-        If Not IsNothing(row) Then num = row("Number").ToString.Substring(0, 4) & TextBox3.Text
-        foundRow = dtable.Select("Number = " & num)
-        Dim lObj, vObj As ListViewItem, y As String, x As Integer, z As String
+        taskNumber = (Date.Today.Year.ToString & TextBox3.Text)
+        If Not IsNothing(row) Then taskNumber = row("Number").ToString.Substring(0, 4) & TextBox3.Text
+        foundRow = dtable.Select("Number = " & taskNumber)
+        Dim lObj, vObj As ListViewItem, notes As String, x As Integer, oldNumber As String
         ' No row means a new task, because ModifyTask never found one.
         If IsNothing(row) Then
             If foundRow.Length > 0 Then
-                MessageBox.Show("Task # '" & num & "' already exists.", "Task", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                DialogResult = 0
+                MessageBox.Show("Task # '" & taskNumber & "' already exists.", "Task", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                DialogResult = DialogResult.None
                 Exit Sub
             End If
             row = dtable.NewRow
-            row("Number") = num
+            row("Number") = taskNumber
             dtable.Rows.Add(row)
             row("Subject") = TextBox1.Text.Trim
             ' Dates are stored as yyyy/MM/dd text. An empty DateCompleted means the task is not
@@ -155,11 +155,11 @@ Public Class TaskSetupFrm
                 vObj.SubItems.Add("")
             End If
             ' The list shows at most 20 characters of the notes, followed by "...".
-            y = row("Notes").ToString
-            If y.Length > 20 Then
-                y = y.Substring(0, 20) & "..."
+            notes = row("Notes").ToString
+            If notes.Length > 20 Then
+                notes = notes.Substring(0, 20) & "..."
             End If
-            vObj.SubItems.Add(y)
+            vObj.SubItems.Add(notes)
             vObj.Tag = row("Number")
             ' MainFrm shows due date and subject, tagged by number. TaskFrm shows every field with
             ' the number as its text.
@@ -170,15 +170,15 @@ Public Class TaskSetupFrm
         Else
             ' Keep the old number, because both lists still identify the item by it after the row
             ' is renumbered.
-            z = row("Number")
+            oldNumber = row("Number")
             ' When editing, a match on the row's own unchanged number is not a duplicate. Only a
             ' changed number that is already taken is refused.
-            If row("Number") <> num And foundRow.Length > 0 Then
-                MessageBox.Show("Task # '" & num & "' already exists.", "Task", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                DialogResult = 0
+            If row("Number") <> taskNumber And foundRow.Length > 0 Then
+                MessageBox.Show("Task # '" & taskNumber & "' already exists.", "Task", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                DialogResult = DialogResult.None
                 Exit Sub
             End If
-            row("Number") = num
+            row("Number") = taskNumber
             row("Subject") = TextBox1.Text.Trim
             row("DueDate") = Format(DateTimePicker1.Value, "yyyy/MM/dd")
             row("Importance") = ComboBox2.Text
@@ -195,13 +195,13 @@ Public Class TaskSetupFrm
 
             ' TaskFrm items carry the number in Text, while MainFrm items carry it in Tag.
             For x = 0 To TaskFrm.getSingletonObject().ListView1.Items.Count - 1
-                If (TaskFrm.getSingletonObject().ListView1.Items(x).Text = z) Then
+                If (TaskFrm.getSingletonObject().ListView1.Items(x).Text = oldNumber) Then
                     vObj = TaskFrm.getSingletonObject().ListView1.Items(x)
                 End If
             Next
 
             For x = 0 To MainFrm.getSingletonObject().ListView1.Items.Count - 1
-                If (MainFrm.getSingletonObject().ListView1.Items(x).Tag = z) Then
+                If (MainFrm.getSingletonObject().ListView1.Items(x).Tag = oldNumber) Then
                     lObj = MainFrm.getSingletonObject().ListView1.Items(x)
                 End If
             Next
@@ -227,11 +227,11 @@ Public Class TaskSetupFrm
                 vObj.Font = New Font("Arial", 8.25, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
                 vObj.SubItems(7).Text = ""
             End If
-            y = row("Notes").ToString
-            If y.Length > 20 Then
-                y = y.Substring(0, 20) & "..."
+            notes = row("Notes").ToString
+            If notes.Length > 20 Then
+                notes = notes.Substring(0, 20) & "..."
             End If
-            vObj.SubItems(8).Text = y
+            vObj.SubItems(8).Text = notes
             vObj.Tag = row("Number")
             MainFrm.getSingletonObject().ListView1.Sort()
             TaskFrm.getSingletonObject().ListView1.Sort()
@@ -294,12 +294,12 @@ Public Class TaskSetupFrm
                 ' Mono closes the dialog even when DialogResult is back to None, so Cancel and a
                 ' save that fails its checks keep the dialog open by cancelling the close.
                 Case DialogResult.Cancel
-                    DialogResult = 0
+                    DialogResult = DialogResult.None
                     e.Cancel = True
                 ' Yes runs the same checks and save as the Save button.
                 Case DialogResult.Yes
                     Button1_Click(sender, e)
-                    e.Cancel = (DialogResult = 0)
+                    e.Cancel = (DialogResult = DialogResult.None)
             End Select
         End If
     End Sub
@@ -313,7 +313,7 @@ Public Class TaskSetupFrm
             ' characters get default handling with no completion.
             If e.KeyChar = "(" Or e.KeyChar = "&" Or e.KeyChar = "'" Or e.KeyChar = "%" Or e.KeyChar = "!" _
             Or e.KeyChar = """" Or e.KeyChar = "$" Or e.KeyChar = "#" Or Asc(e.KeyChar) = 24 Or Asc(e.KeyChar) = 3 _
-            Or Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Or e.KeyChar = Chr(8) Then
+            Or Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Or e.KeyChar = Chr(Keys.Back) Then
                 Exit Sub
             End If
             ' Any other key is applied here by hand: the typed character replaces the selection.
@@ -355,7 +355,7 @@ Public Class TaskSetupFrm
         ' Let clipboard and undo shortcuts through.
         If Asc(e.KeyChar) = 24 Or Asc(e.KeyChar) = 3 Or Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Then Exit Sub
         ' Only digits and backspace are accepted.
-        If Not IsNumeric(e.KeyChar) And e.KeyChar <> Chr(8) Then
+        If Not IsNumeric(e.KeyChar) And e.KeyChar <> Chr(Keys.Back) Then
             Beep()
             e.Handled = True
         End If
@@ -374,16 +374,16 @@ Public Class TaskSetupFrm
     ''' </summary>
     Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         If Not IsNothing(row) Then
-            Dim z As String = row("Number"), lObj As ListViewItem
+            Dim number As String = row("Number"), lObj As ListViewItem
             row.Delete()
             TAccountList.getSingletonObject().SaveTasks()
             For Each lObj In TaskFrm.getSingletonObject().ListView1.Items
-                If lObj.Text = z Then
+                If lObj.Text = number Then
                     TaskFrm.getSingletonObject().ListView1.Items.Remove(lObj)
                 End If
             Next
             For Each lObj In MainFrm.getSingletonObject().ListView1.Items
-                If lObj.Tag = z Then
+                If lObj.Tag = number Then
                     MainFrm.getSingletonObject().ListView1.Items.Remove(lObj)
                 End If
             Next
@@ -402,8 +402,8 @@ Public Class TaskSetupFrm
     End Sub
 
     Private Sub TaskSetupFrm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        ' 112 is the F1 key code. KeyPreview lets the form see it from any control.
-        If e.KeyValue = 112 Then
+        ' KeyPreview lets the form see F1 from any control.
+        If e.KeyValue = Keys.F1 Then
             Help.ShowHelp(Me, SoftwarePath & "\DoMyAccountingHelp.chm", "TaskList.htm")
         End If
     End Sub

@@ -88,34 +88,34 @@ Namespace CustomGridView
 
 #Region "Item Property"
     ''' <summary>
-    ''' Throws when the row has no subitem at nColumns.
+    ''' Throws when the row has no subitem at col.
     ''' </summary>
-    Public Sub SetCell(ByVal nRows As Integer, ByVal nColumns As Integer, ByVal setText As String)
-            MyBase.Items(nRows).SubItems(nColumns).Text = setText
+    Public Sub SetCell(ByVal row As Integer, ByVal col As Integer, ByVal setText As String)
+            MyBase.Items(row).SubItems(col).Text = setText
     End Sub
 
     ''' <summary>
     ''' Trims the text. A column past the row's subitems reads as empty instead of throwing, but the
     ''' row index is not checked.
     ''' </summary>
-    Public Function GetCell(ByVal nRows As Integer, ByVal nColumns As Integer) As String
-            If MyBase.Items(nRows).SubItems.Count > nColumns Then
-                Return Trim(MyBase.Items(nRows).SubItems(nColumns).Text)
+    Public Function GetCell(ByVal row As Integer, ByVal col As Integer) As String
+            If MyBase.Items(row).SubItems.Count > col Then
+                Return Trim(MyBase.Items(row).SubItems(col).Text)
             Else
                 Return ""
             End If
     End Function
 
-    Public Sub DelCell(ByVal nRows As Integer, ByVal nColumns As Integer)
-            MyBase.Items(nRows).SubItems(nColumns).Text = ""
+    Public Sub DelCell(ByVal row As Integer, ByVal col As Integer)
+            MyBase.Items(row).SubItems(col).Text = ""
     End Sub
 
 
 #End Region
 
 #Region "Row Function"
-    Public Sub DelRow(ByVal nRows As Integer)
-            MyBase.Items(nRows).Remove()
+    Public Sub DelRow(ByVal row As Integer)
+            MyBase.Items(row).Remove()
     End Sub
 
     Public Sub AddRow()
@@ -128,15 +128,15 @@ Namespace CustomGridView
     End Sub
 
     ''' <summary>
-    ''' nRows + 1 may equal Items.Count, which appends the row.
+    ''' row + 1 may equal Items.Count, which appends the row.
     ''' </summary>
-    Public Sub InsertRow(ByVal nRows As Integer, ByVal nLocation As Boolean)
+    Public Sub InsertRow(ByVal row As Integer, ByVal insertAfter As Boolean)
             Dim lvItem As New ListViewItem("")
             ' True indeicates after actively selected row and false indicates before selected row
-            If nLocation = True Then
-                MyBase.Items.Insert(nRows + 1, lvItem)
+            If insertAfter = True Then
+                MyBase.Items.Insert(row + 1, lvItem)
             Else
-                MyBase.Items.Insert(nRows, lvItem)
+                MyBase.Items.Insert(row, lvItem)
             End If
             Dim n As Integer
             For n = 1 To MyBase.Columns.Count - 1
@@ -158,16 +158,16 @@ Namespace CustomGridView
             MyBase.Columns.Add(ColumnName, -1, HorizontalAlignment.Left)
     End Sub
 
-    Public Sub DelColumn(ByVal nColumns As Integer)
-            MyBase.Columns.Remove(MyBase.Columns(nColumns))
+    Public Sub DelColumn(ByVal col As Integer)
+            MyBase.Columns.Remove(MyBase.Columns(col))
     End Sub
 
-    Public Sub SetColHeader(ByVal nColumns As Integer, ByVal ColumnName As String)
-            MyBase.Columns(nColumns).Text = ColumnName
+    Public Sub SetColHeader(ByVal col As Integer, ByVal ColumnName As String)
+            MyBase.Columns(col).Text = ColumnName
     End Sub
 
-    Public Function GetColHeader(ByVal nColumns As Integer)
-            Return MyBase.Columns(nColumns).Text
+    Public Function GetColHeader(ByVal col As Integer)
+            Return MyBase.Columns(col).Text
     End Function
 
 #End Region
@@ -191,7 +191,7 @@ Namespace CustomGridView
                 n = n + o.width
                 z = z + 1
             Next
-            Return CInt(z)
+            Return z
     End Function
 
     ''' <summary>
@@ -206,7 +206,7 @@ Namespace CustomGridView
                 If (Y >= o.Bounds.Y) And (Y <= o.Bounds.Y + o.Bounds.Height) Then Exit For
                 z = z + 1
             Next
-            Return CInt(z)
+            Return z
     End Function
     ''' <summary>
     ''' Same test as _FindRow, but returns the row itself, or Nothing when there is no hit.
@@ -232,7 +232,7 @@ Namespace CustomGridView
                 z = z + Cols(i).Width
             Next
             If MyBase.Items.Count > 0 Then z = z + MyBase.Items(0).Bounds.X
-            Return CInt(z)
+            Return z
 
     End Function
 
@@ -319,7 +319,7 @@ Namespace CustomGridView
     ''' Enter raises the DoubleClick event only when a row is selected.
     ''' </summary>
     Private Sub BasicListView_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-            If e.KeyChar = ChrW(13) And MyBase.SelectedItems.Count > 0 Then
+            If e.KeyChar = ChrW(Keys.Enter) And MyBase.SelectedItems.Count > 0 Then
                 Me.OnDoubleClick(e)
             End If
 

@@ -213,7 +213,6 @@ Public Class ComboboxListView
 
     Protected Sub ActivateCell(ByVal row As Integer, ByVal col As Integer)
         Dim tempIndex As Integer
-        Dim tempStr As String
 
         ' Activation with no row or column is ignored.
         If row = -1 Or col = -1 Then
@@ -273,8 +272,7 @@ Public Class ComboboxListView
             cbCombobox.ContextMenu = Me.cbBoxContextMenu
             cbTextbox.Visible = False
             cbButton.Visible = False
-            tempStr = GetCell(ActiveRow, ActiveColumn)
-            tempIndex = SharedFunctions.FindStringExact(Me.cbCombobox, tempStr)
+            tempIndex = SharedFunctions.FindStringExact(Me.cbCombobox, GetCell(ActiveRow, ActiveColumn))
             cbCombobox.SelectedIndex = tempIndex
 
             ' Cell text that is not in the list shows as empty instead of a partial match.
@@ -406,7 +404,7 @@ Public Class ComboboxListView
         Dim tempIndex As Integer
         Dim Jumpkey As String
 
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             ' Enter commits the text and moves forward. Hiding the box raises Leave while JumpFlag
             ' is still 1.
             JumpFlag = 1
@@ -416,7 +414,7 @@ Public Class ComboboxListView
             JumpFlag = 0
             Exit Sub
         End If
-        If e.KeyChar = Chr(27) Then
+        If e.KeyChar = Chr(Keys.Escape) Then
             ' Escape restores the stored cell text before hiding, so Leave reports the old value.
             cbCombobox.Text = Trim(GetCell(ActiveRow, ActiveColumn))
             cbCombobox.Visible = False
@@ -430,7 +428,7 @@ Public Class ComboboxListView
         ' and code 16.
         If e.KeyChar = "("c Or e.KeyChar = "&"c Or e.KeyChar = "'"c Or e.KeyChar = "%"c Or e.KeyChar = "!"c Or _
            e.KeyChar = """"c Or e.KeyChar = "$"c Or e.KeyChar = "#"c Or e.KeyChar = Chr(16) Or Asc(e.KeyChar) = 24 Or _
-           Asc(e.KeyChar) = 3 Or Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Or e.KeyChar = Chr(8) Then
+           Asc(e.KeyChar) = 3 Or Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Or e.KeyChar = Chr(Keys.Back) Then
             'Replace the original one  
             Exit Sub
         End If
@@ -564,11 +562,11 @@ Public Class ComboboxListView
         Dim tempselectionstart As Integer
 
         ' Enter is turned into Tab so it moves on the same way as Tab.
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             e.Handled = True
             SendKeys.Send("{TAB}")
             Exit Sub
-        ElseIf e.KeyChar = Chr(27) Then
+        ElseIf e.KeyChar = Chr(Keys.Escape) Then
             cbTextbox.Text = Trim(GetCell(ActiveRow, ActiveColumn))
             Me.Focus()
             'this one isn't working
@@ -578,7 +576,7 @@ Public Class ComboboxListView
 
         If e.KeyChar = "("c Or e.KeyChar = "&"c Or e.KeyChar = "'"c Or e.KeyChar = "%"c Or e.KeyChar = "!"c Or _
                    e.KeyChar = """"c Or e.KeyChar = "$"c Or e.KeyChar = "#"c Or Asc(e.KeyChar) = 24 Or _
-           Asc(e.KeyChar) = 3 Or Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Or e.KeyChar = Chr(8) Then
+           Asc(e.KeyChar) = 3 Or Asc(e.KeyChar) = 26 Or Asc(e.KeyChar) = 22 Or e.KeyChar = Chr(Keys.Back) Then
             'Replace the original one  
 
             Exit Sub
@@ -596,7 +594,7 @@ Public Class ComboboxListView
 
             ' Amount cells accept digits, one '.' and one leading '-'. A second '.' or '-' is
             ' allowed only when the selection covers the existing one, since typing replaces it.
-            If Not IsNumeric(e.KeyChar) And e.KeyChar <> "." And e.KeyChar <> "-" And e.KeyChar <> Chr(8) Then
+            If Not IsNumeric(e.KeyChar) And e.KeyChar <> "." And e.KeyChar <> "-" And e.KeyChar <> Chr(Keys.Back) Then
                 Beep()
 
                 e.Handled = True
@@ -691,7 +689,6 @@ Public Class ComboboxListView
 
     End Sub
     Private Sub cbTextbox_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles cbTextbox.Leave
-        Dim tempStr As String
         If ColType(ActiveColumn) = ColumnType.NumTextbox Or ColType(ActiveColumn) = ColumnType.Textbox Then
 
             If ColType(ActiveColumn) = ColumnType.NumTextbox Then
@@ -706,8 +703,7 @@ Public Class ComboboxListView
                 End If
             End If
             cbTextbox.Visible = False
-            tempStr = Trim(cbTextbox.Text)
-            RaiseEvent TextboxItemEntered(tempStr, ActiveRow, ActiveColumn, JumpFlag)
+            RaiseEvent TextboxItemEntered(Trim(cbTextbox.Text), ActiveRow, ActiveColumn, JumpFlag)
             If JumpFlag > 0 Then
                 AdjustColumns()
             End If
@@ -790,7 +786,6 @@ Public Class ComboboxListView
         Dim tempTaskStr As String
         Dim i As Integer
         Dim ft As TaskSetupFrm
-        Dim tempFC As Color
 
         If ParentWindowType = "I" Or ParentWindowType = "O" Or ParentWindowType = "A" Or ParentWindowType = "G" Then
             Me.cbCombobox.Visible = False
@@ -826,8 +821,7 @@ Public Class ComboboxListView
             ' are not added to DeletedTransactions.
             Items.RemoveAt(i)
             While Items.Count > i
-                tempFC = Items(i).ForeColor
-                If tempFC.ToString = SharedFunctions.TaxForeColor.ToString Then
+                If Items(i).ForeColor.ToString = SharedFunctions.TaxForeColor.ToString Then
                     Items.RemoveAt(i)
                 Else
                     Exit While
@@ -947,7 +941,7 @@ Public Class ComboboxListView
 
             ' "Yes" or empty is the same convention ActivateCell reads back when showing the box.
             If cbCheckBox.Checked Then
-                RaiseEvent TextboxItemEntered("" & "Yes" & "", ActiveRow, ActiveColumn, JumpFlag)
+                RaiseEvent TextboxItemEntered("Yes", ActiveRow, ActiveColumn, JumpFlag)
             Else
                 RaiseEvent TextboxItemEntered("", ActiveRow, ActiveColumn, JumpFlag)
             End If
@@ -958,11 +952,11 @@ Public Class ComboboxListView
     End Sub
 
     Private Sub cbCheckBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cbCheckBox.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             e.Handled = True
             SendKeys.Send("{TAB}")
             Exit Sub
-        ElseIf e.KeyChar = Chr(27) Then
+        ElseIf e.KeyChar = Chr(Keys.Escape) Then
             cbCheckBox.Checked = (Trim(GetCell(ActiveRow, ActiveColumn)) = "Yes")
             Me.Focus()
             'this one isn't working

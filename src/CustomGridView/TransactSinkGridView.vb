@@ -36,7 +36,7 @@ Public Class TransactSinkGridView
     End Sub
 
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim lvi As Object = _FindItem(e.Y, Me.Items), curRow As Integer, col As Integer, frmJournalEntry As JournalEntryFrm, Item As ListViewItem, Index As Integer, coll As ListView.ListViewItemCollection
+        Dim lvi As Object = _FindItem(e.Y, Me.Items), curRow As Integer, col As Integer, frmJournalEntry As JournalEntryFrm
 
         col = _FindColumn(e.X, Me.Columns)
 
@@ -67,9 +67,7 @@ Public Class TransactSinkGridView
             If Items(curRow).Tag = "N" Then
                 ' insert a new row when clicking below the last used line
                 InsertRow(curRow, False)
-                Coll = Items
-                Item = Coll.Item(curRow)
-                AddHeaderTransaction(GetActiveHeaderIndex(curRow), Item)
+                AddHeaderTransaction(GetActiveHeaderIndex(curRow), Items(curRow))
                 ' Update the Balance field
                 If ParentWindowType = "G" Then
                     ' A positive balance goes into column 2. A negative balance goes into column 1
@@ -109,13 +107,13 @@ Public Class TransactSinkGridView
     End Sub
 
     Private Sub AddTax(ByVal row As Integer, ByVal col As Integer)
-        Dim Description As String = Items(row).ForeColor.ToString, acc As String
+        Dim rowForeColor As String = Items(row).ForeColor.ToString, acc As String
         Dim cd As DataRow, IsSpecified As Boolean, j As Integer, i As Integer
-        Dim Tax() As Double, TaxCount As Integer, TaxName() As String, Attvalue As XmlNode
-        Dim k As Integer, l As Integer, n As Integer, item As ListViewItem, index As Integer, coll As ListView.ListViewItemCollection
+        Dim Tax() As Double, TaxCount As Integer, TaxName() As String, accountNode As XmlNode
+        Dim k As Integer, l As Integer
 
         ' Only process transaction rows
-        If Description <> SystemColors.WindowText.ToString Then Exit Sub
+        If rowForeColor <> SystemColors.WindowText.ToString Then Exit Sub
 
         ' Identify the current account
         acc = Trim(Items(row).Text)
@@ -129,9 +127,7 @@ Public Class TransactSinkGridView
                 ' Delete only tax accounts, since AddTax is also called from Backspace operations (eg previous tax account is deleted)
                 If Trim(Items(row + 1).Text).Substring(0, 4) >= "2201" And Trim(Items(row + 1).Text).Substring(0, 4) <= "2203" Then
                     ' Delete the tax row as well
-                    coll = Items
-                    item = coll.Item(row + 1)
-                    DelHeaderTransaction(GetActiveHeaderIndex(row + 1), item)
+                    DelHeaderTransaction(GetActiveHeaderIndex(row + 1), Items(row + 1))
                     DelRow(row + 1)
                 End If
             Next
@@ -150,11 +146,11 @@ Public Class TransactSinkGridView
 
         ' Find the IRD code for the current combobox entry
         ' Typed text that is no account finds no node and keeps no tax rows.
-        Attvalue = AccountList.GetAccountNode("A" & Split(acc, " ")(0))
+        accountNode = AccountList.GetAccountNode("A" & Split(acc, " ")(0))
 
         ' Loop through the tax rows to compare and delete nonexistent tax rows
         For i = 1 To 3
-            If Not IsNothing(Attvalue) AndAlso Not IsNothing(Attvalue.Attributes("Tax" & i)) AndAlso Attvalue.Attributes("Tax" & i).InnerText = "Y" Then
+            If Not IsNothing(accountNode) AndAlso Not IsNothing(accountNode.Attributes("Tax" & i)) AndAlso accountNode.Attributes("Tax" & i).InnerText = "Y" Then
                 ' TaxCount counts the enabled taxes so far, so a missing tax row is inserted at
                 ' row + TaxCount and tax rows stay in 2201, 2202, 2203 order. For example, with
                 ' Tax1 and Tax3 enabled and only the 2201 row present, the 2203 row goes in at row
@@ -186,9 +182,7 @@ Public Class TransactSinkGridView
                 If Not IsSpecified Then
                     ' Creating new row here
                     InsertRow(row + TaxCount, False)
-                    coll = Items
-                    item = coll.Item(row + TaxCount)
-                    AddHeaderTransaction(GetActiveHeaderIndex(row + TaxCount), item)
+                    AddHeaderTransaction(GetActiveHeaderIndex(row + TaxCount), Items(row + TaxCount))
                     ' Subitems keep their own styles. The tax colors set on the item are what
                     ' OnMouseUp and JumpToNextCell compare against.
                     Items(row + TaxCount).UseItemStyleForSubItems = False
@@ -210,9 +204,7 @@ Public Class TransactSinkGridView
                         Exit For
                     ElseIf Trim(Items(row + j).Text).Substring(0, 4) = "220" & i Then
                         ' Delete rows in the list
-                        coll = Items
-                        item = coll.Item(row + j)
-                        DelHeaderTransaction(GetActiveHeaderIndex(row + j), item)
+                        DelHeaderTransaction(GetActiveHeaderIndex(row + j), Items(row + j))
                         DelRow(row + j)
                         Exit For
                     End If
@@ -222,10 +214,10 @@ Public Class TransactSinkGridView
     End Sub
 
     Private Sub TransactSinkGridView_NewComboItemRequested(ByVal name As String, ByVal comboIndex As Integer, ByVal row As Integer, ByVal col As Integer, ByVal jump As Integer) Handles Me.NewComboItemRequested
-        Dim val As String, AccountNo As String, MsgString As String, ret As DialogResult, Acc As TAccountHeader, AcclistCopy As TAccountList, NewAccount As AccountSetupFrm
+        Dim oldValue As String, quotedName As String, MsgString As String, ret As DialogResult, AcclistCopy As TAccountList, NewAccount As AccountSetupFrm
 
         ' Saving the current value before any modifications
-        val = GetCell(row, col)
+        oldValue = GetCell(row, col)
 
         name = Trim(name)
 
@@ -247,14 +239,14 @@ Public Class TransactSinkGridView
             ' Limit the characters in the account name to 30 characters
             If name.Length > 30 Then name = name.Substring(0, 30)
 
-            If name <> "" Then AccountNo = " '" + name + "'" Else AccountNo = ""
+            If name <> "" Then quotedName = " '" + name + "'" Else quotedName = ""
             ' We are safe here to add the new account
-            MsgString = "Do you want to create a new account" + AccountNo + "?"
+            MsgString = "Do you want to create a new account" + quotedName + "?"
             ret = MessageBox.Show(MsgString, "Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             ' Cancel adding a new account
             If ret = DialogResult.No Then
                 cbCombobox.Text = ""
-                SetCell(row, col, val)
+                SetCell(row, col, oldValue)
                 AddIndent(row, col)
 
                 Exit Sub
@@ -270,7 +262,7 @@ Public Class TransactSinkGridView
                 SetCell(row, col, Trim(NewAccount.NewAccount.Number) + " " + Trim(NewAccount.NewAccount.Name))
             Else
                 cbCombobox.Text = ""
-                SetCell(row, col, val)
+                SetCell(row, col, oldValue)
                 AddIndent(row, col)
                 Exit Sub
             End If
@@ -348,10 +340,10 @@ Public Class TransactSinkGridView
         ' Possible jump directions:
         ' 1 ---> next column
         ' 2 ---> back column
-        ' 3 ---> down row
-        ' 4 ---> up row
-        Dim Y As Integer, evnt As MouseEventArgs, AllRowsVal As Boolean
-        Dim i As Integer, m As Integer
+        ' 3 ---> up row
+        ' 4 ---> down row
+        Dim Y As Integer, evnt As MouseEventArgs, rowIsEmpty As Boolean
+        Dim m As Integer
 
         If jump = 1 And col < Me.Columns.Count - 1 Then   ' jump to the next column
             ' Jumps are simulated left clicks at the middle of the target cell, 2 pixels below the
@@ -368,15 +360,15 @@ Public Class TransactSinkGridView
         ElseIf jump = 1 And col = Me.Columns.Count - 1 Then     ' checking for an empty row
             If Not IsNothing(Items(row + 1).Tag) AndAlso (Items(row + 1).Tag.ToString.StartsWith("H") Or Items(row + 1).Tag = "C" Or Items(row + 1).Tag = "N") Then
                 ' Check if this is the last empty row
-                AllRowsVal = True
+                rowIsEmpty = True
                 For m = 0 To col
                     ' A cell counts as empty when Val gives 0, so the row is treated as empty if
                     ' no cell starts with a nonzero number.
-                    If GetCell(row, m) <> "" AndAlso Val(GetCell(row, m)) <> 0 Then AllRowsVal = False : Exit For
+                    If GetCell(row, m) <> "" AndAlso Val(GetCell(row, m)) <> 0 Then rowIsEmpty = False : Exit For
                 Next
                 ' If this is the last empty row, move on to the next control
                 ' and exit before jumping one more time
-                If AllRowsVal = True Then
+                If rowIsEmpty = True Then
                     ' Skip forward to the next header row, so the click below lands on the row
                     ' after it.
                     If row < Items.Count - 2 Then

@@ -257,10 +257,13 @@ Public Class EntryTests
                    App.Main.Button1_Click(Nothing, Nothing)
                    Dim f As IncomingFrm = IncomingFrm.getSingletonObject
                    Entry.CreateAccount(tax:=True)
-                   Dim row As Integer = Entry.AddLine(f.ListView1, "5100", "Sales", "200")
+                   Dim row As Integer = Entry.AddLine(f.ListView1, "5100", "Sales", "200", "Cake")
                    Assert.Equal("Do you want to create a new account 'Sales'?", Ui.Messages.Last)
                    Assert.Equal("5101 Sales", f.ListView1.GetCell(row, 0))
                    Assert.Equal("2201 GST", f.ListView1.GetCell(row + 1, 0))
+                   Assert.Equal("10.00", f.ListView1.GetCell(row + 1, 1))
+                   ' Leaving the memo unchanged keeps the tax line.
+                   Entry.Type(f.ListView1, row, 2, "Cake")
                    Assert.Equal("10.00", f.ListView1.GetCell(row + 1, 1))
                    Assert.Equal(SharedFunctions.TaxForeColor, f.ListView1.Items(row + 1).ForeColor)
 

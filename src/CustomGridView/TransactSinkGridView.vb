@@ -326,9 +326,9 @@ Public Class TransactSinkGridView
 
             RaiseEvent TransactionModified(Me, row, col, name)
         Else
-            ' Scan for the GST tax rows even when the value does not change, like BackSpace over the first cell
+            ' Scan for the GST tax rows even when the amount does not change, like BackSpace over the first cell
             If IsNothing(Items(row).Tag) Then
-                AddTax(row, col)
+                If ColType(col) = ColumnType.NumTextbox Then AddTax(row, col)
                 RaiseEvent TransactionModified(Me, row, col, name)
             End If
         End If

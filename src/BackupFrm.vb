@@ -348,7 +348,7 @@ Public Class BackupFrm
             Try
                 If System.IO.Directory.Exists(softwareDirectory & "\Data\" & LoadName) Then
                     If System.Windows.Forms.MessageBox.Show("'" & LoadName & _
-                        "' already exists. Do you want to replace it?", "Restore", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then
+                        "' already exists. Do you want to replace it?", "Restore", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) <> DialogResult.Yes Then
                         Return 1
                     End If
                 End If

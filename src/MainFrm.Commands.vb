@@ -323,7 +323,7 @@ Partial Public Class MainFrm
             SetupMDIChild.WindowState = FormWindowState.Normal
         End If
         StatusBar1.Panels(0).Text = SetupMDIChild.Text
-        SetupMDIChild.BringToFront()
+        SetupMDIChild.Activate()
     End Sub
 
     Public Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click, MenuItem39.Click, MenuItem25.Click
@@ -342,7 +342,7 @@ Partial Public Class MainFrm
             SetupMDIChild.WindowState = FormWindowState.Normal
         End If
         StatusBar1.Panels(0).Text = SetupMDIChild.Text
-        SetupMDIChild.BringToFront()
+        SetupMDIChild.Activate()
         Cursor = Cursors.Default
     End Sub
 

@@ -227,7 +227,7 @@ Partial Public Class MainFrm
     ''' </summary>
     Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
         If (TAccountList.getObjects().Count > 0) Then
-            If (MessageBox.Show("This operation will close the current Company. Do you want to continue?", "New Company", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No) Then
+            If (MessageBox.Show("This operation will close the current Company. Do you want to continue?", "New Company", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) <> DialogResult.Yes) Then
                 Return
             End If
         End If
@@ -251,7 +251,7 @@ Partial Public Class MainFrm
     ''' </summary>
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
         If (TAccountList.getObjects().Count > 0) Then
-            If (MessageBox.Show("This operation will close the current Company. Do you want to continue?", "Open Company", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No) Then
+            If (MessageBox.Show("This operation will close the current Company. Do you want to continue?", "Open Company", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) <> DialogResult.Yes) Then
                 Return
             End If
         End If
@@ -495,7 +495,7 @@ Partial Public Class MainFrm
     Private Sub MenuItem45_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem45.Click
 
         If (TAccountList.getObjects().Count > 0) Then
-            If (MessageBox.Show("This operation will close the current Company. Do you want to continue?", "Restore", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No) Then
+            If (MessageBox.Show("This operation will close the current Company. Do you want to continue?", "Restore", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) <> DialogResult.Yes) Then
                 Return
             End If
         End If

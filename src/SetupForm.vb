@@ -684,7 +684,7 @@ Public Class SetupForm
                 ' reopenCompany makes the company reopen at the end of a successful save.
                 reopenCompany = True
                 If MessageBox.Show("Changing Buy and Sell Goods option will reopen the current Company. " & _
-                    "Do you want to continue?", "DoMy Accounting", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.No Then _
+                    "Do you want to continue?", "DoMy Accounting", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) <> Windows.Forms.DialogResult.Yes Then _
                     Return False
                 If Not SharedFunctions.AccountModifyCheck() Then Return False
                 ModifiedFlag = False
@@ -710,7 +710,7 @@ Public Class SetupForm
                     Return False
                 Else
                     If MessageBox.Show("Changing Company Name needs reopen the current company. " & _
-                        "Do you want to continue?", "DoMy Accounting", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.No Then _
+                        "Do you want to continue?", "DoMy Accounting", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) <> Windows.Forms.DialogResult.Yes Then _
                         Return False
 
                     If Not SharedFunctions.AccountModifyCheck() Then Return False

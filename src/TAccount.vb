@@ -266,7 +266,7 @@ Public Class TAccount
         End If
 
         If MessageBox.Show("Are you sure you want to delete account '" & node.Attributes("Number").InnerText & " " & node.Attributes("Name").InnerText & "'?", _
-                                 "Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
+                                 "Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then
             ErrorFlag = 7
             Exit Sub
         End If

@@ -227,6 +227,11 @@ Public Class CompanyTests
                    Assert.Equal("1102 Bank", setup.ListView1.SelectedItems(0).Text.Trim)
 
                    Drive.Pick(setup.ListView1, "1101 Cash")
+                   ' Escape on the question answers Cancel under Mono, and keeps the account.
+                   Ui.Reply(DialogResult.Cancel)
+                   setup.ListView1.MenuItem1.PerformClick()
+                   Assert.NotNull(TAccountList.getSingletonObject().GetAccountNode("A1101"))
+                   Assert.Contains("<A1101", IO.File.ReadAllText(SharedFunctions.DatabasePath & "ChartOfAccount.dat"))
                    Ui.Messages.Clear()
                    setup.ListView1.MenuItem1.PerformClick()
                    Assert.Equal({"Are you sure you want to delete account '1101 Cash'?"}, Ui.Messages)
@@ -239,8 +244,10 @@ Public Class CompanyTests
     Public Sub ChartPrintPreviewListsEveryAccountWithItsBalanceToTheFiscalYearEnd()
         App.NewCompany("Chart Print")
         Ui.Run(Sub()
-                   Drive.Post(Today, "1101 Cash", "1102 Bank", "12.34", "")
                    Dim setup = Drive.OpenChart()
+                   ' Saved while the chart is open behind, then shown as the Setup menu brings the chart back.
+                   Drive.Post(Today, "1101 Cash", "1102 Bank", "12.34", "")
+                   Drive.OpenChart()
                    setup.Button1.PerformClick()
                    Dim preview = App.Main.CRPrintMDIChild
                    Assert.True(preview.Visible)

@@ -810,7 +810,7 @@ Public Class ComboboxListView
             '09/08
             Ans = MessageBox.Show("Are you sure you want to delete task '" & tempTaskStr & "'?", "Confirmation", MessageBoxButtons.YesNo, _
                       MessageBoxIcon.Warning)
-            If Ans = MsgBoxResult.No Then Exit Sub
+            If Ans <> MsgBoxResult.Yes Then Exit Sub
             ft = New TaskSetupFrm()
 
             ft.ModifyTask(SelectedItems(0).Tag)

@@ -244,7 +244,7 @@ Public Class TransactSinkGridView
             MsgString = "Do you want to create a new account" + quotedName + "?"
             ret = MessageBox.Show(MsgString, "Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             ' Cancel adding a new account
-            If ret = DialogResult.No Then
+            If ret <> DialogResult.Yes Then
                 cbCombobox.Text = ""
                 SetCell(row, col, oldValue)
                 AddIndent(row, col)

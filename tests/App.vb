@@ -9,6 +9,8 @@ Public Module App
 
     Public Sub Start()
         If Main IsNot Nothing Then Return
+        ' A folder left by an earlier run whose process had the same id would start on its companies.
+        If IO.Directory.Exists(Folder) Then IO.Directory.Delete(Folder, True)
         Ui.Run(Sub()
                    Main = New MainFrm
                    SharedFunctions.SoftwarePath = Folder

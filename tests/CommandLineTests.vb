@@ -61,8 +61,12 @@ Public Class CommandLineTests
                 Process.Start("xdotool", "key Tab Return").WaitForExit(10000)
                 For i As Integer = 1 To 120
                     Dim ds As New DataSet
-                    ds.ReadXml(loc)
-                    If ds.Tables(0).Rows(0)(0).ToString <> "" Then Return ds.Tables(0).Rows(0)(0).ToString
+                    Try
+                        ds.ReadXml(loc)
+                        If ds.Tables(0).Rows(0)(0).ToString <> "" Then Return ds.Tables(0).Rows(0)(0).ToString
+                    Catch ex As Xml.XmlException
+                        ' Read while the program was writing it.
+                    End Try
                     Threading.Thread.Sleep(500)
                 Next
                 Return ""
